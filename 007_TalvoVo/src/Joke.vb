@@ -1,0 +1,3 @@
+Public Class Joke
+    Public Property status As String
+End Class

@@ -1,0 +1,5 @@
+Imports System.Net.Http
+Imports Newtonsoft.Json
+
+Public Class clsServerRequest
+End Class
