@@ -11,12 +11,13 @@ using System.Windows.Forms;
 namespace Inventor
 {
     /// <summary>
-    /// Local type-equivalent COM interface: TypeIdentifier plus the Guid let the runtime treat it
-    /// as the interop assembly's PartDocument, so the Guid must stay unchanged.
+    /// The part document as a COM interface of the stand-in; it derives from Document, so the
+    /// members a part shares with every document come from there. The Guid is the part
+    /// document's interface id and stays unchanged.
     /// </summary>
-    [ComImport, TypeIdentifier, DefaultMember("Type"), Guid("29F0D463-C114-11D2-B77F-0060B0F159EF")]
+    [ComImport, DefaultMember("Type"), Guid("29F0D463-C114-11D2-B77F-0060B0F159EF")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface PartDocument
+    public interface PartDocument : Document
     {
         /// <summary>
         /// DispId 0 makes Type the default member, matching DefaultMember("Type").
@@ -32,11 +33,20 @@ namespace Inventor
         /// Calls dispatch by this DispId, so the member name can change but the number cannot.
         /// </summary>
         [DispId(83886338)]
-        PartComponentDefinition ComponentDefinition
+        new PartComponentDefinition ComponentDefinition
         {
             [MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig), DispId(83886338)]
             [return: MarshalAs(UnmanagedType.Interface)]
             get;
         }
+
+        Asset ActiveAppearance { get; }
+        Asset ActiveMaterial { get; set; }
+        AssetsEnumerator AppearanceAssets { get; }
+        Assets Assets { get; }
+        string DatabaseRevisionId { get; }
+        MarkStyles MarkStyles { get; }
+        void SaveAs(string FullFileName, bool SaveCopyAs);
+        string SubType { get; set; }
     }
 }

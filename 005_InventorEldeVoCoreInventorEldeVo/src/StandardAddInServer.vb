@@ -85,6 +85,51 @@ Imports InventorEldeVoCore.LanguagesLib
 
 #Region "ApplicationAddInServer Members"
 
+    Private g_inventorApplication As Inventor.Application
+
+    Public Sub Activate(ByVal addInSiteObject As Inventor.ApplicationAddInSite, ByVal firstTime As Boolean) Implements Inventor.ApplicationAddInServer.Activate
+        g_inventorApplication = addInSiteObject.Application
+        Dim _sp As String = Nothing
+        If g_inventorApplication.SoftwareVersion.Major < 21 Then
+            _sp = $" SP{g_inventorApplication.SoftwareVersion.ServicePack}"
+        End If
+        strVersion = "Inventor " & g_inventorApplication.SoftwareVersion.DisplayVersion & _sp
+        mySettings.ReadMySettings()
+
+        oUserInterfaceMgr = g_inventorApplication.UserInterfaceManager
+        m_uiEvents = oUserInterfaceMgr.UserInterfaceEvents
+        m_appEvents = g_inventorApplication.ApplicationEvents
+        AddHandler m_appEvents.OnSaveDocument, AddressOf m_ApplicationEvents_OnSaveDocument
+        AddHandler m_appEvents.OnNewEditObject, AddressOf m_ApplicationEvents_OnNewEditObject
+
+        Dim clientId As String = "{ae875956-8e11-47b0-afbe-7b3a28017b28}"
+        With g_inventorApplication.CommandManager.ControlDefinitions
+            m_EldeVoSheetMetalButton = .AddButtonDefinition("Publish Tool", "EldeVo:PublishTool", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Publish Tool", "Publish Tool")
+            m_EldeVoSheetMetalSettingsButton = .AddButtonDefinition("Settings", "EldeVo:Settings", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Publish Tool settings", "Settings")
+            m_EldeVoHelpButton = .AddButtonDefinition("Help", "EldeVo:Help", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Help", "Help")
+            m_EldeVoAboutButton = .AddButtonDefinition("About", "EldeVo:About", CommandTypesEnum.kNonShapeEditCmdType, clientId, "About and activation", "About")
+            m_SolraLioButton = .AddButtonDefinition("Print Tool", "EldeVo:PrintTool", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Print Tool", "Print Tool")
+            m_EldeVoMarkButton = .AddButtonDefinition("Mark Tool", "EldeVo:MarkTool", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Mark Tool", "Mark Tool")
+            m_EldeVoPropertyButton = .AddButtonDefinition("Property Tool", "EldeVo:PropertyTool", CommandTypesEnum.kNonShapeEditCmdType, clientId, "Property Tool", "Property Tool")
+        End With
+        AddHandler m_EldeVoSheetMetalSettingsButton.OnExecute, AddressOf m_EldeVoSettingsSheetMetal_OnExecute
+        AddHandler m_EldeVoHelpButton.OnExecute, AddressOf m_EldeVoHelp_OnExecute
+
+        AddToUserInterface()
+    End Sub
+
+    Public Sub Deactivate() Implements Inventor.ApplicationAddInServer.Deactivate
+        RemoveHandler m_appEvents.OnSaveDocument, AddressOf m_ApplicationEvents_OnSaveDocument
+        RemoveHandler m_appEvents.OnNewEditObject, AddressOf m_ApplicationEvents_OnNewEditObject
+        RemoveHandler m_EldeVoSheetMetalSettingsButton.OnExecute, AddressOf m_EldeVoSettingsSheetMetal_OnExecute
+        RemoveHandler m_EldeVoHelpButton.OnExecute, AddressOf m_EldeVoHelp_OnExecute
+        RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf MyResolveEventHandler
+        m_uiEvents = Nothing
+        m_appEvents = Nothing
+        oUserInterfaceMgr = Nothing
+        g_inventorApplication = Nothing
+    End Sub
+
     Public ReadOnly Property Automation() As Object Implements Inventor.ApplicationAddInServer.Automation
         Get
             '' This property is provided to allow the AddIn to expose an API 
@@ -398,7 +443,7 @@ Imports InventorEldeVoCore.LanguagesLib
     End Sub
 
     Private Sub m_EldeVoHelp_OnExecute(Context As NameValueMap)
-        Dim psi As ProcessStartInfo = New ProcessStartInfo("https://eldevo.example//blogs") With {
+        Dim psi As ProcessStartInfo = New ProcessStartInfo("https://eldevo.example/blogs") With {
             .UseShellExecute = True
         }
         System.Diagnostics.Process.Start(psi)
@@ -544,7 +589,7 @@ Imports InventorEldeVoCore.LanguagesLib
         gi_Parameters.IV = g_inventorApplication
         gi_Parameters.AssyPath = AssemblyFolder
         gi_Parameters.License = _lic
-        gi_Parameters.GetType().GetMethod("LoadSheetMetalParameters").Invoke(gi_Parameters, Nothing)
+        gi_Parameters.GetType().GetMethod("LoadOnStartUp").Invoke(gi_Parameters, Nothing)
     End Sub
 
     Private Function GetTaalBestand(ByVal strLng As String, ByVal bLngChange As Boolean) As String

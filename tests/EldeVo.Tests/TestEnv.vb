@@ -1,0 +1,58 @@
+Imports System.IO
+Imports System.Reflection
+
+' The tests share one registry, one settings store and one WinForms thread: run them one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Starts the program as the host does: the stand-in application, then the add-in from out/EldeVo.</summary>
+Public Module TestEnv
+    Public ReadOnly Property RepoRoot As String
+        Get
+            Dim dir = New DirectoryInfo(Path.GetDirectoryName(New Uri(GetType(TestEnv).Assembly.CodeBase).LocalPath))
+            Do Until File.Exists(Path.Combine(dir.FullName, "EldeVo.sln"))
+                dir = dir.Parent
+            Loop
+            Return dir.FullName
+        End Get
+    End Property
+
+    Public ReadOnly Property AddInFolder As String
+        Get
+            Return Path.Combine(RepoRoot, "out", "EldeVo")
+        End Get
+    End Property
+
+    Public Function Sample(name As String) As String
+        Return Path.Combine(RepoRoot, "stubs", "samples", name)
+    End Function
+
+    ''' <summary>The settings store every part reads (Config).</summary>
+    Public ReadOnly Property SettingsFile As String
+        Get
+            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Eldevo", "PTconfig.xml")
+        End Get
+    End Property
+
+    ''' <summary>Runs the action and closes each dialog the code shows modally meanwhile.</summary>
+    Public Sub WithDialogsClosed(action As Action)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       f.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
+    Public Function StartAddIn(app As Inventor.Application) As Inventor.ApplicationAddInServer
+        Dim assy = Assembly.LoadFrom(Path.Combine(AddInFolder, "InventorEldeVoCore.dll"))
+        Dim addIn As Inventor.ApplicationAddInServer = Activator.CreateInstance(assy.GetType("InventorEldeVoCore.InventorEldeVo.StandardAddInServer"))
+        WithDialogsClosed(Sub() addIn.Activate(New Inventor.StandIn.AddInSite(app), True))
+        Return addIn
+    End Function
+End Module
