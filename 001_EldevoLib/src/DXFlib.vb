@@ -295,9 +295,11 @@ Public Module DXFlib
     ''' 10-long horizontal line centred on the point. Each block is inserted in front of the
     ''' previous one, so they end up in handle order iHandle + 2, iHandle + 1, iHandle. The
     ''' given X and Y strings are written as they are; only the ±5 values are formatted with '.'
-    ''' decimals.
+    ''' decimals. dimFactor is the caller's cm-to-DXF-unit factor (10 for mm), so the ±5 mm
+    ''' arms scale with the DXF unit.
     ''' </summary>
-    Public Function insertHoleMarker(ByVal lines As System.Collections.ArrayList, ByVal dTextx As String, ByVal dTexty As String, ByVal LayerName As String, pos As Integer) As System.Collections.ArrayList
+    Public Function insertHoleMarker(ByVal lines As System.Collections.ArrayList, ByVal dTextx As String, ByVal dTexty As String, ByVal LayerName As String, pos As Integer, Optional dimFactor As Double = 10) As System.Collections.ArrayList
+        Dim arm As Double = 5 * dimFactor / 10
 
         Dim strDXFversion As String = DXFversion(lines)
         Dim _decimalSeparator As String = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
@@ -315,11 +317,11 @@ Public Module DXFlib
         lines.Insert(pos, " 31")
         lines.Insert(pos, dTexty)
         lines.Insert(pos, " 21")
-        lines.Insert(pos, (tX + 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (tX + arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 11")
         lines.Insert(pos, "0.0")    ' z coordinate
         lines.Insert(pos, " 30")
-        lines.Insert(pos, (ty + 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (ty + arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 20")
         lines.Insert(pos, dTextx)
         lines.Insert(pos, " 10")
@@ -341,13 +343,13 @@ Public Module DXFlib
         lines.Insert(pos, " 31")
         lines.Insert(pos, dTexty)
         lines.Insert(pos, " 21")
-        lines.Insert(pos, (tX + 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (tX + arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 11")
         lines.Insert(pos, "0.0")    ' z coordinate
         lines.Insert(pos, " 30")
         lines.Insert(pos, dTexty)
         lines.Insert(pos, " 20")
-        lines.Insert(pos, (tX - 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (tX - arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 10")
         If strDXFversion <> "R12" Then
             lines.Insert(pos, "AcDbLine")
@@ -365,13 +367,13 @@ Public Module DXFlib
         lines.Insert(pos, "  0")
         lines.Insert(pos, "0.0")    ' z coordinate
         lines.Insert(pos, " 31")
-        lines.Insert(pos, (ty + 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (ty + arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 21")
         lines.Insert(pos, dTextx)
         lines.Insert(pos, " 11")
         lines.Insert(pos, "0.0")    ' z coordinate
         lines.Insert(pos, " 30")
-        lines.Insert(pos, (ty - 5).ToString(CultureInfo.InvariantCulture))
+        lines.Insert(pos, (ty - arm).ToString(CultureInfo.InvariantCulture))
         lines.Insert(pos, " 20")
         lines.Insert(pos, dTextx)
         lines.Insert(pos, " 10")

@@ -47,13 +47,16 @@ Public Class frmPrint
             SendMessage(cboPrinters.Handle, CB_SETCUEBANNER, 0, "Select A4 printer....")
         Else
             ' The box is a drop-down list, so the saved name is selected only if that printer is
-            ' still installed. Otherwise the text stays empty and printing asks for a printer.
+            ' still installed, or offered as the only entry when no printer is installed at all.
+            ' Otherwise the text stays empty and printing asks for a printer.
+            If cboPrinters.Items.Count = 0 Then cboPrinters.Items.Add(mySettings.Printer)
             cboPrinters.Text = mySettings.Printer
         End If
 
         If mySettings.Plotter = "" Then
             SendMessage(cboPlotters.Handle, CB_SETCUEBANNER, 0, "Select A3 printer....")
         Else
+            If cboPlotters.Items.Count = 0 Then cboPlotters.Items.Add(mySettings.Plotter)
             cboPlotters.Text = mySettings.Plotter
         End If
 
@@ -111,9 +114,9 @@ Public Class frmPrint
             End If
 
             If chkA4ModelScale.Checked = True Then
-                .ScaleMode = PrintScaleModeEnum.kPrintBestFitScale
-            Else
                 .ScaleMode = PrintScaleModeEnum.kPrintFullScale
+            Else
+                .ScaleMode = PrintScaleModeEnum.kPrintBestFitScale
             End If
 
             .SubmitPrint()
@@ -160,9 +163,9 @@ Public Class frmPrint
             End If
 
             If chkA3ModelScale.Checked = True Then
-                .ScaleMode = PrintScaleModeEnum.kPrintBestFitScale
-            Else
                 .ScaleMode = PrintScaleModeEnum.kPrintFullScale
+            Else
+                .ScaleMode = PrintScaleModeEnum.kPrintBestFitScale
             End If
             .SubmitPrint()
         End With
@@ -257,7 +260,7 @@ Public Class frmPrint
         Try
             Me.Close()
         Catch ex As Exception
-            MessageBox.Show(ex.Message, "Sheet Metal Export", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ex.Message, "EldeVo", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
     ''' <summary>

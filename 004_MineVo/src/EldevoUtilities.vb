@@ -66,4 +66,57 @@ Public Module EldevoUtilities
     End Class
 
 
+    ' Set by a caller before the parameterless frmAbout.
+    Public _version As String
+    Public EldeVoActivationExist As String
+    Public AssemblyFolder As String
+    Public CommonFilesPath As String
+    Public _App As String
+
+    ''' <summary>frmAbout with the values set in the fields above.</summary>
+    Public Sub frmAbout()
+        frmAbout(_version, EldeVoActivationExist, AssemblyFolder, _App)
+    End Sub
+
+    ''' <summary>A window handle as an owner for Form.Show.</summary>
+    Public Class WindowWrapper
+        Implements System.Windows.Forms.IWin32Window
+
+        Private ReadOnly _hwnd As IntPtr
+
+        Public Sub New(handle As IntPtr)
+            _hwnd = handle
+        End Sub
+
+        Public ReadOnly Property Handle As IntPtr Implements System.Windows.Forms.IWin32Window.Handle
+            Get
+                Return _hwnd
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' Finds the tool's own libraries (EldevoLib.dll, Newtonsoft.Json.dll) in AssyFolder for a
+    ''' tool loaded from bytes: LoadAssemblies loads them at once, MyResolveEventHandler when the
+    ''' runtime asks for them.
+    ''' </summary>
+    Public Class Handelingen
+        Public Property userMPFolder As String
+        Public Property AssyFolder As String
+        Public Property invVersion As Integer
+
+        Public Sub LoadAssemblies()
+            For Each name In {"Newtonsoft.Json", "EldevoLib"}
+                Dim file = Path.Combine(AssyFolder, name & ".dll")
+                If System.IO.File.Exists(file) Then Assembly.LoadFrom(file)
+            Next
+        End Sub
+
+        Public Function MyResolveEventHandler(sender As Object, args As ResolveEventArgs) As Assembly
+            Dim file = Path.Combine(AssyFolder, New AssemblyName(args.Name).Name & ".dll")
+            If System.IO.File.Exists(file) Then Return Assembly.LoadFrom(file)
+            Return Nothing
+        End Function
+    End Class
+
 End Module

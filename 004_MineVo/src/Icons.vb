@@ -121,4 +121,36 @@ Public Class Icons
         End Using
         Return retVal
     End Function
+    ''' <summary>Screen DPI; GetIconAsIcon scales the 16-pixel size by dpi / 96.</summary>
+    Friend Property dpi As Integer = 96
+
+    Private ReadOnly _files As New Dictionary(Of String, Byte())(StringComparer.OrdinalIgnoreCase)
+
+    ''' <summary>
+    ''' Reads every .ico of CommonFilesPath into memory (no file stays locked), by name without
+    ''' extension. A missing folder leaves the set empty.
+    ''' </summary>
+    Sub LoadFolder()
+        _files.Clear()
+        If Not IO.Directory.Exists(CommonFilesPath) Then Return
+        For Each file In IO.Directory.GetFiles(CommonFilesPath, "*.ico")
+            _files(IO.Path.GetFileNameWithoutExtension(file)) = IO.File.ReadAllBytes(file)
+        Next
+    End Sub
+
+    ''' <summary>The icon of that name at 16 * dpi / 96 pixels (the nearest size the file holds);
+    ''' Nothing when LoadFolder found no such file.</summary>
+    Function GetIconAsIcon(name As String) As Icon
+        Dim bytes As Byte() = Nothing
+        If Not _files.TryGetValue(name, bytes) Then Return Nothing
+        Dim size As Integer = 16 * dpi \ 96
+        Return New Icon(New IO.MemoryStream(bytes), size, size)
+    End Function
+
+    ''' <summary>GetIconAsIcon as a bitmap, for the images of buttons and menus.</summary>
+    Function GetIcon(name As String) As Image
+        Dim ico = GetIconAsIcon(name)
+        If ico Is Nothing Then Return Nothing
+        Return ico.ToBitmap()
+    End Function
 End Class

@@ -75,7 +75,7 @@ Public Class frmMark
 
         ' RenderBitmapForDpi throws on a null bitmap, while the BackgroundImage assignments below
         ' accept one.
-        rbnLeft.Image = RenderBitmapForDpi(myIcons.TextAlignLeft, Me.DeviceDpi)
+        rbnLeft.Image = RenderBitmapForDpi(myIcons.TextAlignLeft, CInt(MyBase.CreateGraphics().DpiX))
         rbnMid.BackgroundImageLayout = ImageLayout.Zoom
         rbnMid.BackgroundImage = myIcons.TextAlignCenter
         rbnRight.BackgroundImageLayout = ImageLayout.Zoom
@@ -86,7 +86,7 @@ Public Class frmMark
         btnRotate.BackgroundImageLayout = ImageLayout.Zoom
         btnRotate.BackgroundImage = myIcons.Rotate
         btnDelete.BackgroundImageLayout = ImageLayout.Zoom
-        btnDelete.BackgroundImage = RenderBitmapForDpi(myIcons.Delete, Me.DeviceDpi)
+        btnDelete.BackgroundImage = RenderBitmapForDpi(myIcons.Delete, CInt(MyBase.CreateGraphics().DpiX))
         chkSelect.BackgroundImageLayout = ImageLayout.Zoom
         chkSelect.BackgroundImage = myIcons.Selection
 
@@ -658,15 +658,13 @@ Public Class frmMark
                                 TextBox1.Text = ob.Text
 
                                 ' The override holds centimetres, and times 10 gives the combo's
-                                ' millimetres. '0.5' is rewritten to 0,5, which parses to 0.5
-                                ' where ',' is the decimal separator, giving "5 mm".
+                                ' millimetres. Either separator is read: '0.5' and '0,5' both
+                                ' give "5 mm".
                                 Dim value As Double
                                 Dim tSize = readTextSize()
                                 If Not tSize Is Nothing Then
-                                    If tSize.Contains(".") Then
-                                        tSize = tSize.Replace(".", ",")
-                                    End If
-                                    If Double.TryParse(tSize, value) Then
+                                    tSize = tSize.Replace(",", ".")
+                                    If Double.TryParse(tSize, NumberStyles.Float, CultureInfo.InvariantCulture, value) Then
                                         value = value * 10
                                         tSize = value.ToString & " mm"
                                     End If

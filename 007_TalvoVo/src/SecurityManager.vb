@@ -74,7 +74,7 @@ Public Class SecurityManager
 
         End If
 
-        If CDbl(DecryptVersion(TrialRegCheck)) - TrialReg = 0 Then  '''''check clearence Code
+        If TrialRegCheck IsNot Nothing AndAlso CDbl(DecryptVersion(TrialRegCheck)) - TrialReg = 0 Then  '''''check clearence Code
             Dim TrialDays1% = TrialReg + Trialdays * (24 * 60 * 60)
             If TrialStart < TrialDays1 Then
                 Return True
@@ -438,6 +438,7 @@ Public Class SecurityManager
                 _errorCode = CStr(_Response.StatusCode)
             Catch ex As Exception
                 _errorCode = CStr(_Response.StatusCode)
+                If Not _errorCode = "404" Then _errorCode = "999" '''''any other error answers as server not found
                 Return ex.Message
             End Try
             result = Await _Response.Content.ReadAsStringAsync()

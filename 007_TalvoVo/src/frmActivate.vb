@@ -390,7 +390,6 @@ Public Class frmActivate
         End Select
 
         If args.Name.Contains("Newtonsoft") Then
-            MsgBox(AddinPath)
             Dim nJason As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(AddinPath)
             Return nJason
         End If

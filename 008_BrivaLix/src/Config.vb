@@ -101,8 +101,8 @@ Public Class Config
     Public Property PDFColorsBlack2 As Integer
     Public Property PDFLineWeights2 As Integer
     Public Property PDFResolution2 As Integer = 400
-    Public Property Plaatuitslag As String = ""
-    Public Property PlaatuitslagField As String = ""
+    Public Property Plaatuitslag As String = "=<G_L> x <XB>"
+    Public Property PlaatuitslagField As String = "Plaatuitslag"
     Public Property QtyPropertyField As String = ""
     Public Property Plotter As String = ""
     Public Property Printer As String = ""

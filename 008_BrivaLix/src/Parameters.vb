@@ -90,17 +90,20 @@ Public Class Parameters
         Dim intUnitsCount As Integer
         Dim iPrPrecision As CustomPropertyPrecisionEnum
 
-        If DirectCast(oDoc23, PartDocument).ComponentDefinition.ReferenceComponents.DerivedPartComponents.Count > 0 Then
+        ParamsCount1 = 0
+        ParamsCount2 = 0
+        ParamsCount4 = 0
+        PropCount = 0
+        If Change AndAlso DirectCast(oDoc23, PartDocument).ComponentDefinition.ReferenceComponents.DerivedPartComponents.Count > 0 Then
             For Each o As DerivedPartComponent In DirectCast(oDoc23, PartDocument).ComponentDefinition.ReferenceComponents.DerivedPartComponents
                 If o.SuppressLinkToFile = True Or o.LinkedToFile = False Then
                 Else
                     ' Runs only for linked derived components whose source uses the same subtype
-                    ' ID that later gates the cast to SheetMetalComponentDefinition. The edit
-                    ' itself is made on the component of the first reference feature, not on o.
+                    ' ID that later gates the cast to SheetMetalComponentDefinition.
                     If DirectCast(o.ReferencedDocumentDescriptor.ReferencedDocument, PartDocument).DocumentSubType.DocumentSubTypeID = "{9C464203-9BAE-11D3-8BAD-0060B0CE6BB4}" Then
                         Try
                             Dim oderivedpartcomponent As DerivedPartComponent
-                            oderivedpartcomponent = DirectCast(DirectCast(oDoc23, PartDocument).ComponentDefinition.Features.ReferenceFeatures(1).ReferenceComponent, DerivedPartComponent)
+                            oderivedpartcomponent = o
                             Dim ODerivedPartDefinition As DerivedPartDefinition = oderivedpartcomponent.Definition
                             ' Parameters are excluded only when more than one is derived. The
                             ' edited definition takes effect only once it is assigned back to the
@@ -170,8 +173,7 @@ Public Class Parameters
                 End If
                 For Each oParam In oCompDef.Parameters
                     ' A thickness already exposed without trailing zeros and units counts as
-                    ' compliant and ends the scan. ParamsCount1 is only ever set to 1 here, never
-                    ' cleared.
+                    ' compliant and ends the scan.
                     If oParam.Name = "Thickness" Or oParam.Name = "Stärke" Then
                         If oParam.ExposedAsProperty Then
                             If oParam.CustomPropertyFormat.ShowTrailingZeros = False And oParam.CustomPropertyFormat.ShowUnitsString = False Then
@@ -193,7 +195,7 @@ Public Class Parameters
             ' A missing marker property makes Item throw, and that is counted as a needed property
             ' change.
             Try
-                invProperty = opropset_project1.Item(mySettings.PlaatuitslagField).Value
+                invProperty = opropset_project1.Item(mySettings.PlaatuitslagField)
             Catch ex As Exception
                 PropCount = 1
             End Try

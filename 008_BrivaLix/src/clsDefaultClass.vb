@@ -12,6 +12,20 @@ Public Class clsDefaultClass
     Public Property License As String
     Public Property CommonFilesPath As String
 
+    ''' <summary>
+    ''' The add-in loads this tool from bytes, so the runtime does not look beside it for the
+    ''' tool's own libraries (EldevoLib.dll); they are taken from AssyPath when asked for. This
+    ''' runs before any entry point is compiled.
+    ''' </summary>
+    Public Sub New()
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveOwnLibrary
+    End Sub
+
+    Private Function ResolveOwnLibrary(sender As Object, args As ResolveEventArgs) As Reflection.Assembly
+        If AssyPath Is Nothing Then Return Nothing
+        Return New EldevoUtilities.Handelingen With {.AssyFolder = AssyPath}.MyResolveEventHandler(sender, args)
+    End Function
+
     Public Sub StartPublishTool()
 
         Dim noDocsOpen As Boolean

@@ -360,12 +360,15 @@ Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.
     Dim message As String = "Delete this filter?"
     Dim answer As DialogResult = MessageBox.Show(message, My.Resources.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
     If answer = DialogResult.Yes Then
-        XmlDoc.Load(XmlFile)
-        Dim nodes As XmlNodeList = XmlDoc.SelectNodes("/Workcenters/Workcenter[@Name=" & XPathLiteral(oFilter) & "]")
-        If nodes.Count > 0 Then
-            For Each node In nodes
-                node.ParentNode.RemoveChild(node)
-            Next
+        ' XmlDoc is Nothing when Workcenters.xml does not exist yet: nothing to remove from it.
+        If XmlDoc IsNot Nothing Then
+            XmlDoc.Load(XmlFile)
+            Dim nodes As XmlNodeList = XmlDoc.SelectNodes("/Workcenters/Workcenter[@Name=" & XPathLiteral(oFilter) & "]")
+            If nodes.Count > 0 Then
+                For Each node In nodes
+                    node.ParentNode.RemoveChild(node)
+                Next
+            End If
         End If
         ' Abort tells the caller the filter was deleted, as opposed to OK or Cancel.
         Me.DialogResult = DialogResult.Abort

@@ -184,9 +184,9 @@ Partial Public Class frmSheetMetalExport
             change = True
             ' Second pass applies the changes only after the user confirms.
             ParamStatus = UpdatePartNumber(change)
-            ' Setup progress bar
+            ' Setup progress bar (Nothing: CountItems stopped the pass)
             TSProgressBar1.Minimum = 0
-            TSProgressBar1.Maximum = ParamStatus.Length
+            TSProgressBar1.Maximum = If(ParamStatus Is Nothing, 0, ParamStatus.Length)
             TSProgressBar1.Step = 1
         End If
 
@@ -244,7 +244,7 @@ Partial Public Class frmSheetMetalExport
             ParamStatus = UpdateUnits(change, oNewUnit)
             ' Setup progress bar
             TSProgressBar1.Minimum = 0
-            TSProgressBar1.Maximum = ParamStatus.Length
+            TSProgressBar1.Maximum = If(ParamStatus Is Nothing, 0, ParamStatus.Length)
             TSProgressBar1.Step = 1
         End If
 
@@ -271,7 +271,7 @@ Partial Public Class frmSheetMetalExport
             ParamStatus = UpdateUnits(change, oNewUnit)
             ' Setup progress bar
             TSProgressBar1.Minimum = 0
-            TSProgressBar1.Maximum = ParamStatus.Length
+            TSProgressBar1.Maximum = If(ParamStatus Is Nothing, 0, ParamStatus.Length)
             TSProgressBar1.Step = 1
         End If
 
@@ -310,7 +310,7 @@ Partial Public Class frmSheetMetalExport
             End If
             ' Setup progress bar
             TSProgressBar1.Minimum = 0
-            TSProgressBar1.Maximum = ParamStatus.Length
+            TSProgressBar1.Maximum = If(ParamStatus Is Nothing, 0, ParamStatus.Length)
             TSProgressBar1.Step = 1
         End If
 

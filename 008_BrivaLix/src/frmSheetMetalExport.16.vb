@@ -408,7 +408,7 @@ Partial Public Class frmSheetMetalExport
         End If
     End Sub
 
-    Private Sub tsmiDeleteDrawing_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiDeleteDrawing_Click(sender As Object, e As EventArgs) Handles tsmiDeleteDrawing.Click
         Dim _columnDwg As Integer = 10
         If oTableLayout <> 0 Then
             _columnDwg = 8
@@ -577,7 +577,7 @@ Partial Public Class frmSheetMetalExport
         oIDW2.Close(True)
     End Sub
 
-    Private Sub tsmiOpenFileLocation_Click()
+    Private Sub tsmiOpenFileLocation_Click() Handles tsmiOpenFileLocation.Click
         Dim _column As Integer
         Select Case DataGridView1.Name
             Case "AllPartsGrid"

@@ -18,8 +18,6 @@ Imports Microsoft.Win32
 Partial Public Class frmSheetMetalExport
 	Inherits System.Windows.Forms.Form
 
-	Private invProperty As Inventor.Property
-
 	Function IsFlat(ByVal iTag As Integer, ByVal opart As Inventor.Document) As Boolean
 		Dim oModelLang As String = Nothing
 		Dim oTreeBendLang As String = Nothing
@@ -414,7 +412,7 @@ Partial Public Class frmSheetMetalExport
 			change = True
 			res = CType(UpdateQtyField(change), String())
 			TSProgressBar1.Minimum = 0
-			TSProgressBar1.Maximum = res.Length
+			TSProgressBar1.Maximum = If(res Is Nothing, 0, res.Length)
 			TSProgressBar1.Step = 1
 		End If
 

@@ -22,7 +22,7 @@ Partial Public Class frmSheetMetalExport
     ''' Fills the context menus based on the layout in oTableLayout and on whether a cell or a
     ''' header was pressed. Left presses on a header sort or toggle columns.
     ''' </summary>
-    Private Sub DataGridView1_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub DataGridView1_MouseDown(sender As Object, e As MouseEventArgs) Handles DataGridView1.MouseDown
         ' Vul de context menu strip adhv het celtype waar er RightClick op werd
         _selectedColumn = 0
 

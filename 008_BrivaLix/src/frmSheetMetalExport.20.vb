@@ -139,7 +139,7 @@ Partial Public Class frmSheetMetalExport
                 Dim psi = New ProcessStartInfo("https://publisher.example/create-parts-lists-in-excel/") With {.UseShellExecute = True}
                 Process.Start(psi)
             End If
-            Return True
+            Return False
         End If
         Dim strFileName As String = FindPartslistName("Name", dt2)
         ' A "Name" row with "Stuklijst" and part number "P1" gives "<folder>\Stuklijst P1.xlsx".
@@ -211,7 +211,7 @@ Partial Public Class frmSheetMetalExport
                 Finally
                     ExcelApplication1.DisplayAlerts = True
                 End Try
-                Marshal.ReleaseComObject(ExcelWS1)
+                If Marshal.IsComObject(ExcelWS1) Then Marshal.ReleaseComObject(ExcelWS1)
                 ExcelWS1 = Nothing
 
             Catch ex As Exception
@@ -232,9 +232,9 @@ Partial Public Class frmSheetMetalExport
                 ExcelWK1.Save()
                 ExcelWK1.Close(True)
                 ExcelApplication1.Quit()
-                Marshal.ReleaseComObject(ExcelWS1)
-                Marshal.ReleaseComObject(ExcelWK1)
-                Marshal.ReleaseComObject(ExcelApplication1)
+                If Marshal.IsComObject(ExcelWS1) Then Marshal.ReleaseComObject(ExcelWS1)
+                If Marshal.IsComObject(ExcelWK1) Then Marshal.ReleaseComObject(ExcelWK1)
+                If Marshal.IsComObject(ExcelApplication1) Then Marshal.ReleaseComObject(ExcelApplication1)
                 ExcelWS1 = Nothing
                 ExcelWK1 = Nothing
                 ExcelApplication1 = Nothing
@@ -254,9 +254,9 @@ Partial Public Class frmSheetMetalExport
             ' On the normal path the references were already set to Nothing, so these releases
             ' only act when an exception left objects open partway through.
             If _batch = True OrElse mySettings.CloseExcel = True Then
-                If ExcelWS1 IsNot Nothing Then Marshal.ReleaseComObject(ExcelWS1)
-                If ExcelWK1 IsNot Nothing Then Marshal.ReleaseComObject(ExcelWK1)
-                If ExcelApplication1 IsNot Nothing Then Marshal.ReleaseComObject(ExcelApplication1)
+                If ExcelWS1 IsNot Nothing AndAlso Marshal.IsComObject(ExcelWS1) Then Marshal.ReleaseComObject(ExcelWS1)
+                If ExcelWK1 IsNot Nothing AndAlso Marshal.IsComObject(ExcelWK1) Then Marshal.ReleaseComObject(ExcelWK1)
+                If ExcelApplication1 IsNot Nothing AndAlso Marshal.IsComObject(ExcelApplication1) Then Marshal.ReleaseComObject(ExcelApplication1)
                 ' Collecting twice around the finalizers lets the runtime wrappers drop their COM
                 ' references so the Excel process can exit.
                 GC.Collect()

@@ -129,10 +129,9 @@ Partial Public Class frmSheetMetalExport
             Case "Z"
                 oReturn(0) = 26
         End Select
-        ' The row comes from the last character alone and is converted implicitly to Integer. A
-        ' non-digit there throws.
-        Dim oLen As Char = oVal(oVal.Length - 1)
-        oReturn(1) = oLen.ToString
+        ' The row is the rest after the letter, converted implicitly to Integer. A non-digit there
+        ' throws.
+        oReturn(1) = oVal.Substring(1)
         Return oReturn
     End Function
 

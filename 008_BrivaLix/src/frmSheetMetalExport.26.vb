@@ -365,7 +365,7 @@ Partial Public Class frmSheetMetalExport
 
     End Function
 
-    Private Sub tsmiDefaulSort_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiDefaulSort_Click(sender As Object, e As EventArgs) Handles tsmiDefaulSort.Click
         Dim frm As New frmTableSort With {
                 .oTable = 0,
                 .oTableName = "Sheet Metal Parts",
@@ -383,7 +383,7 @@ Partial Public Class frmSheetMetalExport
     End Sub
 
 
-    Private Sub tsmiDefaulSort2_Click(sender As Object, e As EventArgs)
+    Private Sub tsmiDefaulSort2_Click(sender As Object, e As EventArgs) Handles tsmiDefaulSort2.Click
 
         Dim frm As New frmTableSort With {
                 .oTable = 1,

@@ -5,8 +5,6 @@ Imports FindFileInVault
 Partial Public Class frmSheetMetalExport
     Inherits System.Windows.Forms.Form
 
-    Friend Property IV As Inventor.Application
-
     Dim oDoc As Document
     Private _noVaultConnection As Boolean
     Dim WelkeHandler As Boolean

@@ -4,9 +4,6 @@ Imports System.IO
 Partial Public Class frmSheetMetalExport
     Inherits System.Windows.Forms.Form
 
-    'Inventor
-    Friend Property IV As Inventor.Application
-
     Dim opropset_summary As Inventor.PropertySet
     Dim opropset_project1 As Inventor.PropertySet
 

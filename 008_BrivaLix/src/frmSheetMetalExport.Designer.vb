@@ -1552,4 +1552,27 @@ Partial Class frmSheetMetalExport
         Me.PerformLayout()
 
     End Sub
+
+    ' Controls created above that no other piece declares.
+    Friend WithEvents rbnExportOptionsGEO As System.Windows.Forms.RadioButton
+    Friend WithEvents lblDaysRemaining As System.Windows.Forms.LinkLabel
+    Friend WithEvents tsmiOpenFileLocation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiFindInWindow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BatchEditorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tslCB1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tsSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiPurchased2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TabModel As System.Windows.Forms.TabPage
+    Friend WithEvents TabDrawing As System.Windows.Forms.TabPage
+    Friend WithEvents TabBatch As System.Windows.Forms.TabPage
+    Friend WithEvents rbnPrint As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnCreateView As System.Windows.Forms.RadioButton
+    Friend WithEvents rbnExportBOM_CSV As System.Windows.Forms.RadioButton
+    Friend WithEvents tsmiResetColumns As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents grpVault As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSettings As System.Windows.Forms.Button
+    Friend WithEvents btnBatchTool As System.Windows.Forms.Button
 End Class

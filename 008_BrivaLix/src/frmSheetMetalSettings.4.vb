@@ -17,9 +17,6 @@ Partial Public Class frmSheetMetalSettings
     Friend Property AssemblyFolder As String
     Public Property _assyDoc As String
     Friend Property SheetMetalLic As String
-    Friend Property TabPageSelect As Integer
-    Friend Property CommonFilesPath As String
-    Friend Property oLconfig As String
 #End Region
 
 #Region "Methods"
@@ -29,7 +26,7 @@ Partial Public Class frmSheetMetalSettings
     Public Sub startPTsettings()
         mySettings.ReadMySettings()
         myIcons.CommonFilesPath = CommonFilesPath
-        myIcons.dpi = DeviceDpi
+        myIcons.dpi = CInt(CreateGraphics().DpiX)
         myIcons.LoadFolder()
         Try
             lng = New LanguagesLib.Languages(AssemblyFolder, "Languages")
@@ -272,7 +269,7 @@ Partial Public Class frmSheetMetalSettings
         txtAcadTemplateFile.Text = mySettings.AcadIniFile
         If Not File.Exists(mySettings.AcadIniFile) Then
             txtAcadTemplateFile.Text = "ACAD ini file is missing!"
-            txtAcadTemplateFile.ForeColor = Color.Red
+            txtAcadTemplateFile.ForeColor = Drawing.Color.Red
         End If
         btnHelpAcadIni.Image = myIcons.GetIcon("Question16")
 
@@ -387,8 +384,8 @@ Partial Public Class frmSheetMetalSettings
         SetHandlers()
         RegisterDirtyHandlers(Me)
 
-        ' The tab is looked up by name, so index 0 selects "TabPage0".
-        TabControl1.SelectedTab = TabControl1.TabPages("TabPage" & TabPageSelect)
+        ' The tab is looked up by name; 0 stands for the first tab, TabPage1.
+        TabControl1.SelectedTab = TabControl1.TabPages("TabPage" & If(TabPageSelect = 0, 1, TabPageSelect))
         ' With no config selected, no new config can be derived from it.
         If cboLayerConfig.SelectedIndex = -1 Then
             btnNewConfig.Enabled = False
@@ -406,7 +403,7 @@ Partial Public Class frmSheetMetalSettings
         ' Removing braces, letters and "=" leaves "120,-8" and keeps minus signs. An empty or
         ' malformed value makes Integer.Parse throw.
         Dim vals As String() = Regex.Replace(val, "[\{\}a-zA-Z=]", "").Split(","c)
-        Location = New Point(Integer.Parse(vals(0)), Integer.Parse(vals(1)))
+        Location = New Drawing.Point(Integer.Parse(vals(0)), Integer.Parse(vals(1)))
 
         If Not IsOnScreen(Me) Then
             Me.CenterToScreen()

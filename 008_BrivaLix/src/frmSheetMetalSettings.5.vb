@@ -112,10 +112,8 @@ Partial Public Class frmSheetMetalSettings
         chkInsertSTEPlink.Checked = cfg.InsertFileNameonExport.InsertSTEPlink()
         chkInsertSTEP2link.Checked = cfg.InsertFileNameonExport.InsertSTEP2link()
 
-        ' FileLocationJobs is only loaded when _TabPageSelect is 99.
-        If _TabPageSelect = 99 Then
-            txtFileLocationJobs.Text = cfg.FileLocationJobs
-        End If
+        ' Loaded always, as every Apply writes the box back to FileLocationJobs.
+        txtFileLocationJobs.Text = cfg.FileLocationJobs
     End Sub
     Private Sub btnApplySettings_Click(sender As Object, e As EventArgs) Handles btnApplySettings.Click
         ' This runs before AddSettings, which checks IsWorkCentersDirty and saves XmlWorkCenters.
@@ -170,15 +168,18 @@ Partial Public Class frmSheetMetalSettings
 
         If cboLayerConfig.Items.Count = 0 Then
             'This means the list was never used before
+            ' Detached as below, so that selecting the first name does not reload the
+            ' configuration over the edits made so far.
+            RemoveHandler cboLayerConfig.SelectedIndexChanged, AddressOf SetButtonsLayerConfig
             helper.AvailableConfigs.Add(strLayerConfigName)
             cboLayerConfig.SelectedIndex = 0
+            AddHandler cboLayerConfig.SelectedIndexChanged, AddressOf SetButtonsLayerConfig
         End If
 
         'This will clear the Collection-------------------------------------------------------------------------------------------------------------------------------------------------
         WelkeFilesVault.Clear()  'Clear and make ready for adding new Items
         Dim bNewInitialization As Boolean
         If txtLayerConfigName.Enabled Then
-            strLayerConfigName = txtLayerConfigName.Text
             ' Exiting here leaves WelkeFilesVault cleared and nothing saved.
             If helper.AvailableConfigs.Contains(strLayerConfigName) Then
                 Msg.Warning("This configuration name already exists." & vbCrLf & "Please choose a different name.", grpLayerConfig.Text)
@@ -466,8 +467,8 @@ Partial Public Class frmSheetMetalSettings
         For j As Integer = 0 To nr
             dgvWorkCenters.Rows(j).Cells(2).ReadOnly = True 'Item Field
             dgvWorkCenters.Rows(j).Cells(4).ReadOnly = True 'Category Field
-            ' Only rows 0 to 7 lock the Edit Filter cell, and rows from 8 on stay editable.
-            If j <= 7 Then dgvWorkCenters.Rows(j).Cells(3).ReadOnly = True 'Edit Filter Button
+            ' The 11 built-in rows (0 to 10) lock the Edit Filter cell; rows from the file stay editable.
+            If j <= 10 Then dgvWorkCenters.Rows(j).Cells(3).ReadOnly = True 'Edit Filter Button
         Next
     End Sub
 

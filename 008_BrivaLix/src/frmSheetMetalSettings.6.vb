@@ -164,7 +164,7 @@ Partial Public Class frmSheetMetalSettings
         Fitem = New FileNamingItem
         Fitem.ID = "#settings#"
         Fitem.Value = Me.txtSeparatorPdf.Text
-        Fitem.Suffix = "Model"
+        Fitem.Suffix = If(rbnDrawingProps.Checked, "Drawing", "Model")
         cfg.PdfFileNaming.Add(Fitem)
         For Each item1 As ListViewItem In lvwPdfFileNaming.Items
             Fitem = New FileNamingItem
@@ -409,15 +409,15 @@ Partial Public Class frmSheetMetalSettings
                 Dim cell As New DataGridViewButtonCell()
                 cell.FlatStyle = FlatStyle.Standard
                 cell.Value = "Edit Filter"
-                ' Rows 0 to 7 are fixed and never get an Edit Filter button. Header clicks
+                ' The 11 built-in rows (0 to 10) never get an Edit Filter button. Header clicks
                 ' (RowIndex -1) also fall into this branch and do nothing.
-                If e.RowIndex <= 7 Then
+                If e.RowIndex <= 10 Then
 
                 Else
                     dgvWorkCenters.Rows(e.RowIndex).Cells(3) = cell
                 End If
             Case 3
-                If e.RowIndex <= 7 Then Exit Select
+                If e.RowIndex <= 10 Then Exit Select
                 Dim fi As String = dgvWorkCenters.Rows(e.RowIndex).Cells(2).Value
                 Dim form As New frmFilters()
                 form.oFilter = fi

@@ -48,7 +48,8 @@ namespace Inventor.StandIn
         public SoftwareVersionImpl SoftwareVersionImpl { get; }
         public DesignProjectManagerImpl DesignProjectManagerImpl { get; }
 
-        /// <summary>The host's main window; MainFrameHWND is its handle (0 without a window).</summary>
+        /// <summary>The host's main window; MainFrameHWND is its handle. Without a host (tests) a
+        /// hidden form is made on first use, so that forms owned by the main frame can show.</summary>
         public IWin32Window MainWindow { get; set; }
 
         /// <summary>The document the user works in: the last one opened visible or activated.</summary>
@@ -67,7 +68,14 @@ namespace Inventor.StandIn
 
         public string Caption => "Inventor (stand-in)" + (ActiveDocumentImpl != null ? " - " + ActiveDocumentImpl.DisplayName : "");
         public string LanguageCode { get; set; } = "en-US";
-        public int MainFrameHWND => MainWindow == null ? 0 : MainWindow.Handle.ToInt32();
+        public int MainFrameHWND
+        {
+            get
+            {
+                if (MainWindow == null) MainWindow = new Form { ShowInTaskbar = false, Text = "Inventor (stand-in)" };
+                return MainWindow.Handle.ToInt32();
+            }
+        }
         public bool SilentOperation { get; set; }
         public bool _LibraryDocumentModifiable { get; set; }
 

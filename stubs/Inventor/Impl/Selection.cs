@@ -184,11 +184,12 @@ namespace Inventor.StandIn
         /// <summary>The window AddChild took, or null.</summary>
         public Control Child { get; private set; }
 
-        /// <summary>Takes a tool's window (by handle) into this dockable window; it shows while the
-        /// dockable window is visible.</summary>
+        /// <summary>Takes a tool's window (by handle) into this dockable window: the window's own frame
+        /// stands for the dockable window's, with its title; it shows while the dockable window is visible.</summary>
         public void AddChild(IntPtr HWND)
         {
             Child = Control.FromHandle(HWND) ?? throw new ArgumentException("No window with handle " + HWND + " in this process.");
+            Child.Text = Title;
             Child.Visible = Visible && !Deleted;
         }
 

@@ -22,7 +22,6 @@ namespace Inventor.StandIn
         public AssetLibraries AssetLibraries => throw new NotImplementedException();
         public ColorSchemes ColorSchemes => throw new NotImplementedException();
         public DisplayOptions DisplayOptions => throw new NotImplementedException();
-        public FileOptions FileOptions => throw new NotImplementedException();
         public GeneralOptions GeneralOptions => throw new NotImplementedException();
         public string GetTemplateFile(DocumentTypeEnum DocumentType, SystemOfMeasureEnum SystemOfMeasure, DraftingStandardEnum DraftingStandard) => throw new NotImplementedException();
     }
@@ -70,19 +69,10 @@ namespace Inventor.StandIn
         public FlatPatternFeatures Features => throw new NotImplementedException();
         public FlatBendResults FlatBendResults => throw new NotImplementedException();
         public FlatPatternOrientations FlatPatternOrientations => throw new NotImplementedException();
-        public FlatPunchResults FlatPunchResults => throw new NotImplementedException();
         public Edges GetEdgesOfType(FlatPatternEdgeTypeEnum EdgeType, bool GetSideEdges) => throw new NotImplementedException();
         public PlanarSketches Sketches => throw new NotImplementedException();
         public SurfaceBodies SurfaceBodies => throw new NotImplementedException();
         public Face TopFace => throw new NotImplementedException();
-    }
-
-    public partial class UserInterfaceManagerImpl
-    {
-    }
-
-    public partial class PointImpl
-    {
     }
 
     public partial class AssemblyComponentDefinitionImpl
@@ -106,7 +96,6 @@ namespace Inventor.StandIn
 
     public partial class DocumentImpl
     {
-        public BrowserPanes BrowserPanes => throw new NotImplementedException();
         public ReferencedOLEFileDescriptors ReferencedOLEFileDescriptors => throw new NotImplementedException();
         public SelectSet SelectSet => throw new NotImplementedException();
         public stdole.IPictureDisp Thumbnail => throw new NotImplementedException();
@@ -120,10 +109,6 @@ namespace Inventor.StandIn
     public partial class ParametersImpl
     {
         public ReferenceParameters ReferenceParameters => throw new NotImplementedException();
-    }
-
-    public partial class DockableWindowImpl
-    {
     }
 
     public partial class PartDocumentImpl

@@ -1,0 +1,105 @@
+Imports System.Xml
+Imports Inventor
+
+' Members of the export dialog that only the export, drawing, Excel and XML jobs reach. They are
+' declared here so the dialog compiles and opens; each is finished with the issue of its job.
+Partial Public Class frmSheetMetalExport
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>True when the dialog runs on a single part; lets unfolding and post-processing run
+    ''' without the licence. Nothing sets it yet (export job).</summary>
+    Private bPartOnlyForm As Boolean
+
+    ''' <summary>Reads the REVISIONID / CONFIGURATION comments back from a written DXF.</summary>
+    Private dxfRead As HelperDXF
+
+    Private Shared Function NotYet(job As String) As Exception
+        Return New NotImplementedException("Comes with the " & job & " job.")
+    End Function
+
+    Public Function GetFilenameValue(mDoc As Document, item As FileNamingItem, _row As Integer) As String
+        Throw NotYet("export naming")
+    End Function
+
+    ''' <summary>Removes \ / : * ? " &lt; &gt; | from a property value, as findIllegalChars does for
+    ''' file names; empty gives Nothing.</summary>
+    Function findIllegalPropChars(value As String) As String
+        Return findIllegalChars(value)
+    End Function
+
+    Public Function CreateSingleStandardDrawing(part As Object, row As Integer, singleDrawing As Boolean, template As String) As Boolean
+        Throw NotYet("Create Sheet Metal Drawings")
+    End Function
+
+    Public Sub AddOverallDim(sheet As Object)
+        Throw NotYet("Create Sheet Metal Drawings")
+    End Sub
+
+    Public Function CreatePartsList(drawing As Object, name As String) As Boolean
+        Throw NotYet("Create Sheet Metal Drawings")
+    End Function
+
+    Public Sub ImportParts(folder As String)
+        Throw NotYet("import parts")
+    End Sub
+
+    Public Sub OleSavePictureFile(picture As Object, file As String)
+        Throw NotYet("thumbnail")
+    End Sub
+
+    ''' <summary>Abort callback of GetThumbnailImage: never aborts.</summary>
+    Public Function ThumbnailCallback() As Boolean
+        Return False
+    End Function
+
+    Public Sub GenerateXMLnode2(xmlDoc As XmlDocument, node As XmlNode)
+        Throw NotYet("BOM XML")
+    End Sub
+
+    Public Sub GenerateXMLnode3(xmlDoc As XmlDocument, node As XmlNode)
+        Throw NotYet("BOM XML")
+    End Sub
+
+    Public Sub VullenXMLparts(doc As Object, xmlDoc As XmlDocument, rowIndex As Integer, node As XmlNode, compDef As Object, project As String)
+        Throw NotYet("BOM XML")
+    End Sub
+
+    Public Sub VP_VullenXMLpartsTEST(occurrence As Object, xmlDoc As XmlDocument, node As XmlNode, compDef As Object, project As String)
+        Throw NotYet("BOM XML")
+    End Sub
+
+    Public Sub ExportPartsListCSV(fields As Object, listType As Integer, target As String, extension As String, x As Object, isOrd As Boolean)
+        Throw NotYet("CSV parts list")
+    End Sub
+
+    Public Sub GeneratePDFlist(logFolder As String, index As Integer, folder As String, stepName As String, merge As Boolean, masterDrawing As Boolean, logFile As String, sTime As Date)
+        Throw NotYet("workflow PDF")
+    End Sub
+
+    Public Sub _printPDF24(pdf As String)
+        Throw NotYet("workflow PDF")
+    End Sub
+
+    ''' <summary>Sorts the grid on the flat-pattern column's tag.</summary>
+    Private Class ImageComparer
+        Implements IComparer
+
+        Public Function Compare(x As Object, y As Object) As Integer Implements IComparer.Compare
+            Throw NotYet("grid menus")
+        End Function
+    End Class
+
+    ''' <summary>The 999 comments a written DXF carries (REVISIONID, CONFIGURATION).</summary>
+    Private Class HelperDXF
+        Public Property RevisionID As String
+        Public Property ExportConfig As String
+
+        Public Sub Load(file As String)
+            Throw NotYet("export")
+        End Sub
+
+        Public Sub GetRevisionID()
+            Throw NotYet("export")
+        End Sub
+    End Class
+End Class

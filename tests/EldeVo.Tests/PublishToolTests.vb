@@ -1,0 +1,116 @@
+Imports System.IO
+Imports System.Reflection
+Imports Inventor.StandIn
+
+Public Class PublishToolTests
+    ''' <summary>The stand-in application with the given sample open (none for Nothing); its main
+    ''' window owns the tool's window, as in the host.</summary>
+    Private Shared Function NewApp(sample As String) As InventorApplication
+        File.Delete(SettingsFile)
+        Dim app As New InventorApplication() With {.MainWindow = New Form()}
+        If sample IsNot Nothing Then app.Documents.Open(TestEnv.Sample(sample), True)
+        Return app
+    End Function
+
+    Private Shared Function ExportDialog() As Form
+        Return Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmSheetMetalExport")
+    End Function
+
+    ''' <summary>Clicks the ribbon's Publish Tool button and returns the export dialog it opened
+    ''' (modeless, as Config.ShowModal is off).</summary>
+    Private Shared Function OpenFromRibbon(app As InventorApplication) As Form
+        StartAddIn(app)
+        app.CommandManagerImpl.Definitions.Find("EldeVo:PublishTool").Execute()
+        Return ExportDialog()
+    End Function
+
+    ''' <summary>Starts the tool as the add-in does, with the licence string given.</summary>
+    Private Shared Function OpenWithLicense(app As InventorApplication, license As String) As Form
+        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
+        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
+        tool.IV = app
+        tool.AssyPath = AddInFolder
+        tool.License = license
+        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
+        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
+        Return ExportDialog()
+    End Function
+
+    Private Shared Function Grid(form As Form) As DataGridView
+        Return CType(form.GetType().GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), DataGridView)
+    End Function
+
+    ''' <summary>File name | qty | thickness | material of each row.</summary>
+    Private Shared Function Rows(form As Form) As List(Of String)
+        Return Grid(form).Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(0).Value}|{r.Cells(4).Value}|{r.Cells(5).Value}|{r.Cells(6).Value}").OrderBy(Function(r) r).ToList()
+    End Function
+
+    <Fact>
+    Public Sub PublishToolListsTheAssemblysSheetMetalPartsWithTheirQuantities()
+        Dim form = OpenFromRibbon(NewApp("Frame.iam"))
+        Try
+            ' Frame.iam: Plate once, Bracket twice, Shaft (not sheet metal) not listed.
+            Assert.Equal({"Bracket|2|2 mm|Steel", "Plate|1|3 mm|Stainless Steel"}, Rows(form))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithNoDocumentOpenTheDialogOpensEmpty()
+        Dim form = OpenFromRibbon(NewApp(Nothing))
+        Try
+            Assert.Equal("SheetMetalGrid", Grid(form).Name)
+            Assert.Equal(0, Grid(form).RowCount)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OnlyTheLicensedStringDropsTheLiteTitle()
+        Dim app = NewApp("Frame.iam")
+        Dim form = OpenWithLicense(app, "False;False")
+        Assert.Equal("Publish Tool Lite - [Frame ]", form.Text)
+        form.Close()
+        form = OpenWithLicense(app, "True;False")
+        Assert.Equal("Publish Tool - [Frame ]", form.Text)
+        form.Close()
+    End Sub
+    <Fact>
+    Public Sub ChoosingAnotherWorkCentreRebuildsTheGrid()
+        Dim form = OpenFromRibbon(NewApp("Frame.iam"))
+        Try
+            Application.DoEvents()   ' Shown joins the work-centre combo
+            Dim tsCB0 = CType(form.GetType().GetProperty("tsCB0", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), ToolStripComboBox)
+            tsCB0.ComboBox.SelectedValue = 200
+            Assert.Equal("AllPartsGrid", Grid(form).Name)
+            Assert.Equal({"Bracket|2", "Plate|1", "Shaft|1"}, Grid(form).Rows.Cast(Of DataGridViewRow).Select(Function(r) $"{r.Cells(0).Value}|{r.Cells(5).Value}").OrderBy(Function(r) r))
+            tsCB0.ComboBox.SelectedValue = 202
+            Assert.Equal("DrawingsGrid", Grid(form).Name)
+            Assert.Equal({"Bracket.idw"}, Grid(form).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub SuppressedAndReferenceOccurrencesAreNotCounted()
+        Dim folder = Path.Combine(Path.GetTempPath(), "PublishToolQty")
+        Directory.CreateDirectory(folder)
+        For Each f In {"Frame.iam", "Plate.ipt", "Bracket.ipt", "Shaft.ipt"}
+            File.Copy(TestEnv.Sample(f), Path.Combine(folder, f), True)
+        Next
+        Dim asm = Path.Combine(folder, "Frame.iam")
+        File.WriteAllText(asm, File.ReadAllText(asm).
+            Replace("<Occurrence name=""Bracket:2"" file=""Bracket.ipt""", "<Occurrence name=""Bracket:2"" file=""Bracket.ipt"" suppressed=""true""").
+            Replace("<Occurrence name=""Plate:1"" file=""Plate.ipt"" />", "<Occurrence name=""Plate:1"" file=""Plate.ipt"" /><Occurrence name=""Plate:2"" file=""Plate.ipt"" bomStructure=""Reference"" />"))
+        Dim app = NewApp(Nothing)
+        app.Documents.Open(asm, True)
+        Dim form = OpenFromRibbon(app)
+        Try
+            Assert.Equal({"Bracket|1|2 mm|Steel", "Plate|1|3 mm|Stainless Steel"}, Rows(form))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+End Class
