@@ -209,11 +209,11 @@ Public Module DXFlib
         lines.Insert(pos, "Continuous")  ' Line Type
         lines.Insert(pos, "6")
         lines.Insert(pos, oColorIndex.PadLeft(5))   ' Color Index and line weight
-        lines.Insert(pos, "62")
+        lines.Insert(pos, " 62")
         lines.Insert(pos, "     0")
         lines.Insert(pos, "70")
         lines.Insert(pos, LName)
-        lines.Insert(pos, "2")
+        lines.Insert(pos, "  2")
         If strDXFversion <> "R12" Then
             lines.Insert(pos, "AcDbLayerTableRecord")
             lines.Insert(pos, "100")
@@ -249,6 +249,7 @@ Public Module DXFlib
                             index += 1
                         End While
                         lines.RemoveRange(LayerStartIndex, index - LayerStartIndex)
+                        index = LayerStartIndex
                     End If
                     index += 1
                 End While

@@ -114,12 +114,11 @@ Partial Public Class frmSheetMetalExport
             End If
             oPartFullPath = DataGridView1.Rows(i).Cells(iCell).Tag
             If oPartFullPath.StartsWith("?") Then oPartFullPath = oPartFullPath.Substring(1)
-            Dim oFile As String = Nothing
-            ' The loop variable is declared outside the loop, so when no file name matches the
-            ' row, oFile keeps the last entry of AllPartsList (or Nothing if the list is empty),
-            ' and that file decides the output folder.
-            For Each oFile In AllPartsList
-                If System.IO.Path.GetFileNameWithoutExtension(oFile) = DataGridView1.Rows(i).Cells(0).Value Then
+            ' The row's part decides the output folder; without a matching part, the drawing.
+            Dim oFile As String = oPartFullPath
+            For Each f As String In AllPartsList
+                If System.IO.Path.GetFileNameWithoutExtension(f) = DataGridView1.Rows(i).Cells(0).Value Then
+                    oFile = f
                     Exit For
                 End If
             Next
@@ -252,7 +251,7 @@ Partial Public Class frmSheetMetalExport
                                     Case "Plot Date"
                                         oTable.Rows(ii)(1) = DateTime.Now.ToString(Globalization.CultureInfo.CurrentCulture)
                                 End Select
-                                If ii > 0 Then sSep = ";"
+                                If sNotes <> "" Then sSep = ";"
                                 ' Each checked row's cells are joined with "," and the rows with
                                 ' ";". For example, rows a,b and c,d give "a,b;c,d".
                                 sNotes &= sSep & String.Join(",", oTable.Rows(ii).ItemArray.Select(Function(f) If(IsDBNull(f), "", f.ToString())))
@@ -522,9 +521,11 @@ Partial Public Class frmSheetMetalExport
             End If
             tmpFile2 = DataGridView1.Rows(i).Cells(iCell).Tag
             If tmpFile2.StartsWith("?") Then tmpFile2 = tmpFile2.Substring(1)
-            Dim oFile As String = Nothing
-            For Each oFile In AllPartsList
-                If System.IO.Path.GetFileNameWithoutExtension(oFile) = DataGridView1.Rows(i).Cells(0).Value Then
+            ' The row's part decides the output folder; without a matching part, the drawing.
+            Dim oFile As String = tmpFile2
+            For Each f As String In AllPartsList
+                If System.IO.Path.GetFileNameWithoutExtension(f) = DataGridView1.Rows(i).Cells(0).Value Then
+                    oFile = f
                     Exit For
                 End If
             Next

@@ -47,9 +47,10 @@ Partial Public Class frmSheetMetalExport
 
                 strDir = FolderLocation(strBestandsnaam, AblaufFolder)
 
-                ' Index 0 is unused, and the folder builder gets indexes 1 to 4.
+                ' Index 0 is unused, and the folder builder gets indexes 1 to 4; 1 is the part
+                ' name (folder rule "PartName").
                 Dim FolderArray(4) As String
-                FolderArray(1) = JobFolder
+                FolderArray(1) = If(JobFolder, IO.Path.GetFileNameWithoutExtension(strBestandsnaam))
                 FolderArray(2) = JobNumber
                 FolderArray(3) = Nothing
                 FolderArray(4) = DataGridView1.Rows(iDXF).Cells(6).Value
@@ -142,7 +143,7 @@ Partial Public Class frmSheetMetalExport
                             Next
 
                             Dim oRefFile As Inventor.ReferencedOLEFileDescriptor
-                            oRefFile = ProDoc.ReferencedOLEFileDescriptors.Add(strFileName, OLEDocumentTypeEnum.kOLEDocumentLinkObject)
+                            oRefFile = ProDoc.ReferencedOLEFileDescriptors.Add(strFullName, OLEDocumentTypeEnum.kOLEDocumentLinkObject)
                             ' Saves the part itself, so the source document changes on disk.
                             ProDoc.Save()
                         End If

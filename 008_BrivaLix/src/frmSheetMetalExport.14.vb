@@ -518,6 +518,8 @@ Partial Public Class frmSheetMetalExport
                         Select Case lines.Item(i)
                             Case "  8"
                                 strLayerNamePosition = i
+                            Case " 62"
+                                strColorIndexPosition = i
                             Case " 10"
                                 strPosX1 = lines.Item(i + 1)
                             Case " 20"
@@ -550,7 +552,8 @@ Partial Public Class frmSheetMetalExport
 
                         If xMax = Math.Abs(aaa - totalX) And yMax = Math.Abs(ccc - totalY) Then
                             lines(strLayerNamePosition + 1) = strLayerName
-                            lines(strColorIndexPosition + 1) = oColorIndex
+                            ' A line without its own colour (code 62) keeps the layer's.
+                            If strColorIndexPosition > 0 Then lines(strColorIndexPosition + 1) = oColorIndex
                             Exit For
                         End If
 

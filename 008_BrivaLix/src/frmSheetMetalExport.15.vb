@@ -416,8 +416,10 @@ Partial Public Class frmSheetMetalExport
                                             End If
 
                                             If IsFlat(i, PartDoc) = True Then
-                                                Exported = DataGridView1.Item(9, 0).Tag
-                                                If Exported = "100" Then
+                                                ' Only "not flat" ("10000" in this row's column 9
+                                                ' Tag) keeps the row ticked with a warning.
+                                                Exported = DataGridView1.Item(9, i).Tag
+                                                If Exported = "10000" Then
                                                     DataGridView1.Rows(i).Cells(9).Value = myIcons.GetIcon("Warning")
                                                     DataGridView1.Rows(i).Cells(1).Value = True
                                                 Else

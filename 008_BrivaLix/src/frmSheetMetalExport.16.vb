@@ -468,6 +468,7 @@ Partial Public Class frmSheetMetalExport
 
     Private Sub tsmiCreateDrawing_Click(sender As Object, e As EventArgs) Handles tsmiCreateDrawing.Click
         Dim intRow As Integer = DataGridView1.CurrentCell.RowIndex
+        tsmiCreateDrawings.Tag = If(oTableLayout = 0, "0", "1")
         If Not System.IO.File.Exists(oLayerXMLfile) Then
             System.Windows.Forms.MessageBox.Show("Drawing Template is not set." & vbCrLf &
                 "Go to the settings dialog and set the templates.", strAppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -279,6 +279,9 @@ Partial Public Class frmSheetMetalExport
     Private Sub tsmiCreateDrawings_Click(sender As Object, e As EventArgs) Handles tsmiCreateDrawings.Click
         Dim change As Boolean = False
         Dim ParamErrorString() As String
+        ' "0": the sheet-metal grid takes the SheetMetal drawing templates, "1": other grids the
+        ' Standard ones.
+        tsmiCreateDrawings.Tag = If(oTableLayout = 0, "0", "1")
         ' This is a dry run with change = False. It only collects the part names for the status
         ' report and creates nothing. The drawings are created by the second call, after the user
         ' confirms.

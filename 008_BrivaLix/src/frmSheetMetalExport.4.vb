@@ -438,9 +438,11 @@ Partial Public Class frmSheetMetalExport
                 'If Subfolder with files
                 If (Directory.EnumerateFiles(strFolderZipSource).Count <> 0) OrElse (Directory.EnumerateDirectories(strFolderZipSource).Count <> 0) Then
 
-                    ' The path ends in ".7z" in both branches. strDateiendung changes only the
-                    ' name written to the log.
-                    Dim strFolderZipDestination As String = strLogFolder & "\" & Subfolder & "-" & strJobNumber & ".7z"
+                    ' A .7z archive with 7-Zip, else a .zip one.
+                    Dim strPathExeProgramFilesFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+                    Dim exe7z As String = Combine(strPathExeProgramFilesFolder, "7-Zip\7z.exe")
+                    Dim strDateiendung = If(IO.File.Exists(exe7z), ".7z", ".zip")
+                    Dim strFolderZipDestination As String = strLogFolder & "\" & Subfolder & "-" & strJobNumber & strDateiendung
 
                     ' If an old archive cannot be deleted, this subfolder is skipped rather than
                     ' the run failing. ZipFile.CreateFromDirectory would throw if the file still
@@ -455,13 +457,8 @@ Partial Public Class frmSheetMetalExport
 
                     Thread.Sleep(2000) '2s
 
-                    Dim strDateiendung = ".zip"
-                    Dim strPathExeProgramFilesFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
-                    Dim exe7z As String = Combine(strPathExeProgramFilesFolder, "7-Zip\7z.exe")
-
                     'If 7z.exe exists
                     If IO.File.Exists(exe7z) Then
-                        strDateiendung = ".7z"
                         ' "a" adds to the archive. The trailing \* archives the folder's contents
                         ' rather than the folder itself.
                         Dim args As String = "a """ & strFolderZipDestination & """ """ & strFolderZipSource & """\*"

@@ -549,12 +549,12 @@ Partial Public Class frmSheetMetalExport
 											oPartDoc.Close(True)
 										End If
 										' When IsFlat is True the row is not exported in this
-										' pass. A Tag of "100" on the first row's column 9 keeps
-										' the row checked with a warning; anything else unchecks
-										' it.
+										' pass. A row whose only finding is "not flat" (code
+										' "10000" in its column 9 Tag) stays checked with a
+										' warning; anything else unchecks it.
 										If IsFlat(row1, oPartDoc) = True Then
-											Dim TestFlat As String = DataGridView1.Item(9, 0).Tag
-											If TestFlat = "100" Then
+											Dim TestFlat As String = DataGridView1.Item(9, row1).Tag
+											If TestFlat = "10000" Then
 												DataGridView1.Rows(row1).Cells(9).Value = myIcons.GetIcon("Warning")
 												DataGridView1.Rows(row1).Cells(1).Value = True
 											Else

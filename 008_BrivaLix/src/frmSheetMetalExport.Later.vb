@@ -17,10 +17,6 @@ Partial Public Class frmSheetMetalExport
         Return New NotImplementedException("Comes with the " & job & " job.")
     End Function
 
-    Public Function GetFilenameValue(mDoc As Document, item As FileNamingItem, _row As Integer) As String
-        Throw NotYet("export naming")
-    End Function
-
     ''' <summary>Removes \ / : * ? " &lt; &gt; | from a property value, as findIllegalChars does for
     ''' file names; empty gives Nothing.</summary>
     Function findIllegalPropChars(value As String) As String
@@ -52,26 +48,6 @@ Partial Public Class frmSheetMetalExport
         Return False
     End Function
 
-    Public Sub GenerateXMLnode2(xmlDoc As XmlDocument, node As XmlNode)
-        Throw NotYet("BOM XML")
-    End Sub
-
-    Public Sub GenerateXMLnode3(xmlDoc As XmlDocument, node As XmlNode)
-        Throw NotYet("BOM XML")
-    End Sub
-
-    Public Sub VullenXMLparts(doc As Object, xmlDoc As XmlDocument, rowIndex As Integer, node As XmlNode, compDef As Object, project As String)
-        Throw NotYet("BOM XML")
-    End Sub
-
-    Public Sub VP_VullenXMLpartsTEST(occurrence As Object, xmlDoc As XmlDocument, node As XmlNode, compDef As Object, project As String)
-        Throw NotYet("BOM XML")
-    End Sub
-
-    Public Sub ExportPartsListCSV(fields As Object, listType As Integer, target As String, extension As String, x As Object, isOrd As Boolean)
-        Throw NotYet("CSV parts list")
-    End Sub
-
     Public Sub GeneratePDFlist(logFolder As String, index As Integer, folder As String, stepName As String, merge As Boolean, masterDrawing As Boolean, logFile As String, sTime As Date)
         Throw NotYet("workflow PDF")
     End Sub
@@ -89,17 +65,4 @@ Partial Public Class frmSheetMetalExport
         End Function
     End Class
 
-    ''' <summary>The 999 comments a written DXF carries (REVISIONID, CONFIGURATION).</summary>
-    Private Class HelperDXF
-        Public Property RevisionID As String
-        Public Property ExportConfig As String
-
-        Public Sub Load(file As String)
-            Throw NotYet("export")
-        End Sub
-
-        Public Sub GetRevisionID()
-            Throw NotYet("export")
-        End Sub
-    End Class
 End Class

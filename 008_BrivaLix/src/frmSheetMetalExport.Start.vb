@@ -342,6 +342,7 @@ Partial Public Class frmSheetMetalExport
                 .Cells(8).Value = myIcons.GetIcon(If(dwg Is Nothing, "Nothing", "InventorIDW"))
                 .Cells(8).Tag = If(dwg, "Nothing")
                 .Cells(9).Value = PropText(part, DesignSet, "Part Number")
+                .Cells(9).Tag = part.FullFileName
                 .Cells(10).Value = PropText(part, SummarySet, "Title")
                 .Cells(13).Value = PropText(part, SummarySet, "Subject")
                 .Cells(17).Value = PropText(part, DesignSet, "Stock Number")

@@ -43,7 +43,6 @@ Partial Public Class frmSheetMetalExport
             book.Close(False)
             Return dt
         Catch ex As Exception
-            Console.Error.WriteLine("DBG " & ex.ToString())
             Return Nothing
         Finally
             If excel IsNot Nothing Then excel.Quit()
@@ -54,5 +53,27 @@ Partial Public Class frmSheetMetalExport
     ''' later search the parts list in parallel).</summary>
     Public Function ImportExceltoDatatable28(file As String, sheet As String) As DataTable
         Return ImportExceltoDatatable(file, sheet)
+    End Function
+
+    ''' <summary>
+    ''' CreateObject for this tool. Mono's Interaction.CreateObject looks for the class that
+    ''' carries the ProgId only in the folder of the calling assembly's file, and the add-in loads
+    ''' this tool from bytes (no file), so there it always fails. On Mono the class is looked up
+    ''' among the libraries in the tool's folder (AssemblyFolder); elsewhere, and when none
+    ''' carries the ProgId, Interaction.CreateObject answers.
+    ''' </summary>
+    Private Function CreateObject(ProgId As String) As Object
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso IO.Directory.Exists(AssemblyFolder) Then
+            For Each file In IO.Directory.GetFiles(AssemblyFolder, "*.dll")
+                Try
+                    For Each t In Reflection.Assembly.LoadFrom(file).GetExportedTypes()
+                        Dim ids = t.GetCustomAttributes(GetType(Runtime.InteropServices.ProgIdAttribute), False)
+                        If ids.Length > 0 AndAlso CType(ids(0), Runtime.InteropServices.ProgIdAttribute).Value = ProgId Then Return Activator.CreateInstance(t)
+                    Next
+                Catch ex As Exception
+                End Try
+            Next
+        End If
+        Return Interaction.CreateObject(ProgId)
     End Function
 End Class

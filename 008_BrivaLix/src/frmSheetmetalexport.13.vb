@@ -161,7 +161,7 @@ Partial Public Class frmSheetMetalExport
                     angle = Math.PI - angle
                 End If
                 angle = System.Math.Round(angle / Math.PI * 180, prec)
-                radius = Math.Round(oBend.InnerRadius * 10, prec)
+                radius = Math.Round(oBend.InnerRadius * lengthfactor, prec)
                 Dim strBendInfoText As String = Nothing
                 If mySettings.BendDirection = True Then strBendInfoText = strDirectionText
                 If mySettings.BendAngle = True Then strBendInfoText = strBendInfoText & angle

@@ -50,6 +50,8 @@ Public Class frmThumbnailPreview
 
     Private Sub LoadCustomProperties(doc As Inventor.Document)
         DataGridView1.Rows.Clear()
+        ' No document is shown in the export dialog's preview yet: nothing to list.
+        If doc Is Nothing Then Return
 
         Dim customPropSet As Inventor.PropertySet = doc.PropertySets.Item("Inventor User Defined Properties")
 

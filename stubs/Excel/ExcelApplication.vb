@@ -26,6 +26,7 @@ Namespace Global.ExcelStandIn
 
         ''' <summary>Opens an .xlsx file; throws when it does not exist or is no workbook.</summary>
         Public Function Open(Filename As String, Optional UpdateLinks As Object = Nothing, Optional [ReadOnly] As Object = Nothing) As Workbook
+            Filename = Workbook.Native(Filename)
             Dim wb As New Workbook(Me, New XLWorkbook(Filename), Filename)
             _open.Add(wb)
             Return wb
@@ -65,9 +66,15 @@ Namespace Global.ExcelStandIn
         ''' <summary>Writes the workbook to the file (silently over an existing one); the workbook
         ''' is then that file.</summary>
         Public Sub SaveAs(Filename As String)
+            Filename = Native(Filename)
             Book.SaveAs(Filename)
             FullName = IO.Path.GetFullPath(Filename)
         End Sub
+
+        ''' <summary>The path with this system's separator (callers build paths with "\").</summary>
+        Friend Shared Function Native(file As String) As String
+            Return file.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        End Function
 
         Public Sub Save()
             Book.SaveAs(FullName)

@@ -40,7 +40,6 @@ namespace Inventor.StandIn
     public partial class SheetMetalComponentDefinitionImpl
     {
         public SheetMetalStyle ActiveSheetMetalStyle => throw new NotImplementedException();
-        public DataIO DataIO => throw new NotImplementedException();
         public new SheetMetalFeatures Features => throw new NotImplementedException();
         public iPartMember iPartMember => throw new NotImplementedException();
         public UnfoldMethod UnfoldMethod { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
@@ -64,14 +63,11 @@ namespace Inventor.StandIn
 
     public partial class FlatPatternImpl
     {
-        public SurfaceBody Body => throw new NotImplementedException();
         public Face BottomFace => throw new NotImplementedException();
         public FlatPatternFeatures Features => throw new NotImplementedException();
-        public FlatBendResults FlatBendResults => throw new NotImplementedException();
         public FlatPatternOrientations FlatPatternOrientations => throw new NotImplementedException();
         public Edges GetEdgesOfType(FlatPatternEdgeTypeEnum EdgeType, bool GetSideEdges) => throw new NotImplementedException();
         public PlanarSketches Sketches => throw new NotImplementedException();
-        public SurfaceBodies SurfaceBodies => throw new NotImplementedException();
         public Face TopFace => throw new NotImplementedException();
     }
 
