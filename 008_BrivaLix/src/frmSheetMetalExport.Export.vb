@@ -312,14 +312,6 @@ Partial Public Class frmSheetMetalExport
         node.AppendChild(el)
     End Sub
 
-    Private Shared Function PropValue(doc As Document, setId As String, name As String) As String
-        Try
-            Return CStr(doc.PropertySets.Item(setId).Item(name).Value)
-        Catch ex As Exception
-            Return ""
-        End Try
-    End Function
-
     ''' <summary>
     ''' Fills a Part node from the document: part number, description, revision, material, the
     ''' file, the project, and (rowIndex of a grid row; 9999 is the main document) the row's
@@ -327,10 +319,10 @@ Partial Public Class frmSheetMetalExport
     ''' </summary>
     Public Sub VullenXMLparts(doc As Object, xmlDoc As XmlDocument, rowIndex As Integer, node As XmlNode, compDef As Object, project As String)
         Dim d As Document = doc
-        AddXmlValue(xmlDoc, node, "PartNumber", PropValue(d, DesignSet, "Part Number"))
-        AddXmlValue(xmlDoc, node, "Description", PropValue(d, DesignSet, "Description"))
-        AddXmlValue(xmlDoc, node, "Revision", PropValue(d, SummarySet, "Revision Number"))
-        AddXmlValue(xmlDoc, node, "Material", PropValue(d, DesignSet, "Material"))
+        AddXmlValue(xmlDoc, node, "PartNumber", PropText(d, DesignSet, "Part Number"))
+        AddXmlValue(xmlDoc, node, "Description", PropText(d, DesignSet, "Description"))
+        AddXmlValue(xmlDoc, node, "Revision", PropText(d, SummarySet, "Revision Number"))
+        AddXmlValue(xmlDoc, node, "Material", PropText(d, DesignSet, "Material"))
         AddXmlValue(xmlDoc, node, "FileName", Path.GetFileName(d.FullFileName))
         AddXmlValue(xmlDoc, node, "Project", project)
         If rowIndex = 9999 Then
@@ -361,7 +353,7 @@ Partial Public Class frmSheetMetalExport
 
     Private Sub AddAssemblyNode(xmlDoc As XmlDocument, node As XmlNode, asmDoc As Document, level As Integer)
         If asmDoc.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then Exit Sub
-        Dim asmNode As XmlNode = MaakStartUpConfiguratieAssy(xmlDoc, PropValue(asmDoc, DesignSet, "Part Number"), CStr(level))
+        Dim asmNode As XmlNode = MaakStartUpConfiguratieAssy(xmlDoc, PropText(asmDoc, DesignSet, "Part Number"), CStr(level))
         node.AppendChild(asmNode)
         Dim counts As New Dictionary(Of Document, Integer)
         For Each occ As ComponentOccurrence In CType(asmDoc, AssemblyDocument).ComponentDefinition.Occurrences
@@ -371,7 +363,7 @@ Partial Public Class frmSheetMetalExport
         Next
         For Each kv In counts
             Dim item As XmlElement = xmlDoc.CreateElement("Item")
-            item.SetAttribute("PartNumber", PropValue(kv.Key, DesignSet, "Part Number"))
+            item.SetAttribute("PartNumber", PropText(kv.Key, DesignSet, "Part Number"))
             item.SetAttribute("Quantity", CStr(kv.Value))
             asmNode.AppendChild(item)
         Next
@@ -386,7 +378,7 @@ Partial Public Class frmSheetMetalExport
             Dim row = DataGridView1.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = Path.GetFileNameWithoutExtension(part.FullFileName))
             If row Is Nothing OrElse Not CBool(row.Cells(1).Value) Then Continue For
             Dim item As XmlElement = xmlDoc.CreateElement("Item")
-            item.SetAttribute("PartNumber", PropValue(part, DesignSet, "Part Number"))
+            item.SetAttribute("PartNumber", PropText(part, DesignSet, "Part Number"))
             item.SetAttribute("Quantity", CStr(UsedQuantity(part)))
             node.AppendChild(item)
         Next
