@@ -336,7 +336,7 @@ Partial Public Class frmSheetMetalExport
                 End If
                 ' All three branches write the same temp file; Image.FromFile holds that file open
                 ' for as long as the loaded image is alive.
-                Dim CatchFile As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\PartThumbnail.wmf"
+                Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
                 OleSavePictureFile(ipdThumb, CatchFile)
                 picPreview.Image = Image.FromFile(CatchFile, True)
 
@@ -360,6 +360,7 @@ Partial Public Class frmSheetMetalExport
 
                 'check if document is already open
                 Dim blnAlreadyOpen As Boolean
+                oDocThumb = Nothing
                 ' Compares full paths so a document already open is reused and not closed
                 ' afterwards.
                 For Each _activeDoc As Document In IV.Documents
@@ -380,7 +381,7 @@ Partial Public Class frmSheetMetalExport
                 End If
 
                 Dim ipdThumb As stdole.IPictureDisp = oDocThumb.Thumbnail
-                Dim CatchFile As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\PartThumbnail.wmf"
+                Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
                 OleSavePictureFile(ipdThumb, CatchFile)
                 picPreview.Image = Image.FromFile(CatchFile, True)
                 lblDescription.Text = String.Empty
@@ -402,7 +403,7 @@ Partial Public Class frmSheetMetalExport
                             LabelSingleMass.Text = ""
                             Exit Sub
                         End If
-                        Dim CatchFile As String = My.Computer.FileSystem.SpecialDirectories.Temp & "\PartThumbnail.wmf"
+                        Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
 
                         OleSavePictureFile(ipdThumb, CatchFile)
                         picPreview.Image = Image.FromFile(CatchFile, True)
@@ -449,7 +450,10 @@ Partial Public Class frmSheetMetalExport
             Dim oDrawDoc As DrawingDocument = IV.Documents.Open(strDocFile, False)
             Dim ipdThumb As stdole.IPictureDisp = oDrawDoc.Thumbnail
 
-            Dim oMetafile As New Metafile(New IntPtr(ipdThumb.Handle), New WmfPlaceableFileHeader)
+            ' No Metafile from a picture handle on Mono: the picture goes through a file as above.
+            Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
+            OleSavePictureFile(ipdThumb, CatchFile)
+            Dim oMetafile As Image = Image.FromFile(CatchFile, True)
             Dim oCallback As New System.Drawing.Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
             picPreview.Image = oMetafile.GetThumbnailImage(picPreview.Width, picPreview.Height, oCallback, IntPtr.Zero)
 

@@ -39,15 +39,6 @@ Partial Public Class frmSheetMetalExport
         Throw NotYet("import parts")
     End Sub
 
-    Public Sub OleSavePictureFile(picture As Object, file As String)
-        Throw NotYet("thumbnail")
-    End Sub
-
-    ''' <summary>Abort callback of GetThumbnailImage: never aborts.</summary>
-    Public Function ThumbnailCallback() As Boolean
-        Return False
-    End Function
-
     Public Sub GeneratePDFlist(logFolder As String, index As Integer, folder As String, stepName As String, merge As Boolean, masterDrawing As Boolean, logFile As String, sTime As Date)
         Throw NotYet("workflow PDF")
     End Sub

@@ -144,6 +144,7 @@ Partial Public Class frmSheetMetalExport
         AddHandler tsmUpdateQty.TextChanged, AddressOf SetUpdateButton
         AddHandler btnReadVault.CheckedChanged, AddressOf SetButtons2
         AddHandler DataGridView1.CellValueChanged, AddressOf HandlersAction
+        AddHandler btnFlatPatternMap.Click, AddressOf btnFlatPatternMap_Click_1
     End Sub
 
     ''' <summary>A ticked or edited cell: the status shows the ticked count at once.</summary>
@@ -170,6 +171,7 @@ Partial Public Class frmSheetMetalExport
     ''' the grid gets the work centre's columns and no rows.
     ''' </summary>
     Public Sub SelectFilter(ByVal filterId As Integer, ByVal noDocs As Boolean)
+        RemoveHandler DataGridView1.SelectionChanged, AddressOf DataGridView1_SelectionChanged
         DataGridView1.Rows.Clear()
         DataGridView1.Columns.Clear()
         AllPartsList.Clear()
@@ -200,6 +202,8 @@ Partial Public Class frmSheetMetalExport
         End Select
 
         TSFileStatusExport.Text = CountCheckBoxes() & "/" & DataGridView1.RowCount & " " & lng("Files")
+        AddHandler DataGridView1.SelectionChanged, AddressOf DataGridView1_SelectionChanged
+        DataGridView1_SelectionChanged(DataGridView1, EventArgs.Empty)
     End Sub
 
     ''' <summary>"Sheet Metal", "All", "Drawings" or "Structures" (built-in ids; a custom work
@@ -211,15 +215,64 @@ Partial Public Class frmSheetMetalExport
             Case 204 : Return "Structures"
             Case 4, 200, 201, 205 : Return "All"
         End Select
-        Dim name = dictionary.FirstOrDefault(Function(kv) kv.Value = filterId).Key
-        If name IsNot Nothing AndAlso IO.File.Exists(helper.WorkCentersXML) Then
-            Dim xml As New XmlDocument
-            xml.Load(helper.WorkCentersXML)
-            For Each node As XmlNode In xml.SelectNodes("Workcenters/Workcenter")
-                If node.Attributes(0).Value = name AndAlso node.Attributes("Type")?.Value = "Sheet Metal" Then Return "Sheet Metal"
-            Next
-        End If
+        If CustomWorkCenter(filterId)?.Attributes("Type")?.Value = "Sheet Metal" Then Return "Sheet Metal"
         Return "All"
+    End Function
+
+    ''' <summary>The Workcenter element of a custom work centre (by its name in tsCB0), Nothing for
+    ''' the built-in ones.</summary>
+    Private Function CustomWorkCenter(filterId As Integer) As XmlNode
+        If BuiltInFilters.Any(Function(f) f.Id = filterId) Then Return Nothing
+        Dim name = dictionary.FirstOrDefault(Function(kv) kv.Value = filterId).Key
+        If name Is Nothing OrElse Not IO.File.Exists(helper.WorkCentersXML) Then Return Nothing
+        Dim xml As New XmlDocument
+        xml.Load(helper.WorkCentersXML)
+        For Each node As XmlNode In xml.SelectNodes("Workcenters/Workcenter")
+            If node.Attributes(0).Value = name Then Return node
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' True when the part meets the custom work centre's Item conditions (Condition 0 is,
+    ''' 1 contains, 2 ends with, 3 starts with, 4 is empty, 5 is not: the frmFilters list), all
+    ''' of them (Operator AND) or one (OR); True without a custom work centre.
+    ''' </summary>
+    Private Function MeetsWorkCenter(part As Document, centre As XmlNode) As Boolean
+        If centre Is Nothing Then Return True
+        Dim items = centre.SelectNodes("Item")
+        If items.Count = 0 Then Return True
+        Dim anyOf = centre.Attributes("Operator")?.Value = "OR"
+        For Each item As XmlNode In items
+            Dim value = WorkCenterValue(part, item.Attributes("Property").Value)
+            Dim wanted = item.Attributes("Value").Value
+            Dim hit As Boolean
+            Select Case CInt(item.Attributes("Condition").Value)
+                Case 0 : hit = (value = wanted)
+                Case 1 : hit = value.Contains(wanted)
+                Case 2 : hit = value.EndsWith(wanted)
+                Case 3 : hit = value.StartsWith(wanted)
+                Case 4 : hit = (value = "")
+                Case 5 : hit = (value <> wanted)
+            End Select
+            If hit = anyOf Then Return anyOf
+        Next
+        Return Not anyOf
+    End Function
+
+    ''' <summary>A filter property of the part: "File Name", "Folder Path", or an iProperty of
+    ''' that name (the custom ones included); "" when the part has none.</summary>
+    Private Shared Function WorkCenterValue(part As Document, name As String) As String
+        Select Case name
+            Case "File Name" : Return Path.GetFileName(part.FullFileName)
+            Case "Folder Path" : Return Path.GetDirectoryName(part.FullFileName)
+        End Select
+        For Each setId In {SummarySet, CompanySet, DesignSet, DocSummarySet}
+            For Each p As [Property] In part.PropertySets.Item(setId)
+                If p.Name = name Then Return CStr(p.Value)
+            Next
+        Next
+        Return ""
     End Function
 
     ''' <summary>The part documents of the active document: the part itself, or every part an
@@ -273,24 +326,25 @@ Partial Public Class frmSheetMetalExport
     Private Const CompanySet As String = "{D5CDD502-2E9C-101B-9397-08002B2CF9AE}"
 
     ''' <summary>Layout 0: one row per sheet-metal part (filter 2 only parts with bends, 3 only
-    ''' parts without), then the flat-pattern and drawing state of each row (loadDrawingData,
+    ''' parts without, 203 only parts with threaded holes, a custom work centre only parts that
+    ''' meet its conditions), then the flat-pattern and drawing state of each row (loadDrawingData,
     ''' which also greys out library parts).</summary>
     Private Sub FillSheetMetal(filterId As Integer)
         Dim item As Integer = 1
+        Dim centre = CustomWorkCenter(filterId)
         For Each part In ActiveParts()
             If part.DocumentSubType.DocumentSubTypeID <> SheetMetalSubType Then Continue For
             Dim compDef As SheetMetalComponentDefinition = CType(part, PartDocument).ComponentDefinition
             Select Case filterId
                 Case 2 : If compDef.Bends.Count = 0 Then Continue For
                 Case 3 : If compDef.Bends.Count > 0 Then Continue For
+                ' A part without a solid body has no threaded holes.
+                Case 203 : If compDef.SurfaceBodies.Count = 0 OrElse Not hasThreadedHoles(compDef) Then Continue For
             End Select
+            If Not MeetsWorkCenter(part, centre) Then Continue For
             Dim qty = UsedQuantity(part)
             Dim sizes = UpdateDimensions(part.FullFileName, part, compDef)
-            Dim unfold As String = ""
-            Try
-                unfold = compDef.UnfoldMethod.Name
-            Catch ex As Exception
-            End Try
+            Dim unfold As String = kFactor(compDef)
             AllPartsList.Add(part.FullFileName)
             Dim r = DataGridView1.Rows.Add()
             With DataGridView1.Rows(r)
@@ -317,15 +371,18 @@ Partial Public Class frmSheetMetalExport
     End Sub
 
     ''' <summary>Layout 1: one row per part (200 all, 201 no sheet metal, 4 and 205 library
-    ''' parts: content-center parts are library files).</summary>
+    ''' parts: content-center parts are library files; a custom work centre the parts that meet
+    ''' its conditions).</summary>
     Private Sub FillParts(filterId As Integer)
         Dim item As Integer = 1
+        Dim centre = CustomWorkCenter(filterId)
         For Each part In ActiveParts()
             Dim isLibrary = isLibraryFile(part.FullFileName)
             Select Case filterId
                 Case 201 : If part.DocumentSubType.DocumentSubTypeID = SheetMetalSubType Then Continue For
                 Case 4, 205 : If Not isLibrary Then Continue For
             End Select
+            If Not MeetsWorkCenter(part, centre) Then Continue For
             Dim dwg = FindDrawingFile(part.FullFileName)
             AllPartsList.Add(part.FullFileName)
             Dim r = DataGridView1.Rows.Add()

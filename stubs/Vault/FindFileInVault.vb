@@ -80,13 +80,16 @@ Namespace Global.FindFileInVault
             Return "--" & vaultTime.ToString("yyyyMMddHHmmss") & "-" & status
         End Function
 
-        ''' <summary>The ";"-list of the vault's drawings (.idw, .dwg) that name the file.</summary>
+        ''' <summary>The ";"-list of the vault's drawings (.idw, .dwg) that name the file as a model,
+        ''' each with its workspace path (beside the file).</summary>
         Public Shared Function WhereUsedFiles(path As String, handler As Boolean) As String
             If VaultFolder Is Nothing OrElse String.IsNullOrEmpty(path) Then Return ""
-            Dim name = IO.Path.GetFileName(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Dim local = path.Replace("\"c, IO.Path.DirectorySeparatorChar)
+            Dim model As New Text.RegularExpressions.Regex("[""/\\]" & Text.RegularExpressions.Regex.Escape(IO.Path.GetFileName(local)) & """")
             Dim drawings = IO.Directory.GetFiles(VaultFolder).
-                Where(Function(f) {".idw", ".dwg"}.Contains(IO.Path.GetExtension(f).ToLower()) AndAlso IO.File.ReadAllText(f).Contains(name))
-            Return String.Join(";", drawings)
+                Where(Function(f) {".idw", ".dwg"}.Contains(IO.Path.GetExtension(f).ToLower()) AndAlso model.IsMatch(IO.File.ReadAllText(f))).
+                Select(Function(f) IO.Path.Combine(IO.Path.GetDirectoryName(local), IO.Path.GetFileName(f)))
+            Return String.Join(";", drawings.OrderBy(Function(f) f))
         End Function
     End Class
 

@@ -51,6 +51,8 @@ Public Class PublishToolTests
         Try
             ' Frame.iam: Plate once, Bracket twice, Shaft (not sheet metal) not listed.
             Assert.Equal({"Bracket|2|2 mm|Steel", "Plate|1|3 mm|Stainless Steel"}, Rows(form))
+            ' Unfold: the k-factor of the sheet-metal style's linear unfold method.
+            Assert.Equal({"0.44", "0.44"}, Grid(form).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(8).Value)))
         Finally
             form.Close()
         End Try
@@ -109,6 +111,75 @@ Public Class PublishToolTests
         Dim form = OpenFromRibbon(app)
         Try
             Assert.Equal({"Bracket|1|2 mm|Steel", "Plate|1|3 mm|Stainless Steel"}, Rows(form))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+    Private Shared Function Member(form As Form, name As String) As Object
+        Return form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+    End Function
+
+    Private Shared Function IsDark(image As Image, x As Integer, y As Integer) As Boolean
+        Return CType(image, Bitmap).GetPixel(x, y).GetBrightness() < 0.5
+    End Function
+
+    <Fact>
+    Public Sub SelectingARowShowsThatPartsThumbnail()
+        Dim form = OpenFromRibbon(NewApp("Frame.iam"))
+        Try
+            Application.DoEvents()
+            Dim picPreview = CType(Member(form, "picPreview"), PictureBox)
+            Dim dgv = Grid(form)
+            ' The flat patterns scaled into 256 x 256 with a 16 px margin: the top edge of Plate
+            ' (200 x 100) lies at y 72, that of Bracket (120 x 80) at y 53.
+            For Each name In {"Plate", "Bracket"}
+                Dim row = dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = name)
+                dgv.CurrentCell = row.Cells(0)
+                Application.DoEvents()
+                Assert.Equal(New Size(256, 256), picPreview.Image.Size)
+                Assert.Equal(name = "Plate", IsDark(picPreview.Image, 128, 72))
+                Assert.Equal(name = "Bracket", IsDark(picPreview.Image, 128, 53))
+                Assert.Equal(If(name = "Plate", "Plate 3 mm", "Bracket 2 mm"), CType(Member(form, "lblDescription"), TextBox).Text)
+            Next
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WorkCentresFilterTheGridByTheirConditions()
+        Dim folder = Path.Combine(Path.GetTempPath(), "PublishToolWorkCentres")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(Path.Combine(folder, "Design Data", "Eldevo"))
+        For Each f In {"Frame.iam", "Plate.ipt", "Bracket.ipt", "Shaft.ipt", Path.Combine("Design Data", "Eldevo", "DXFlayers.xml")}
+            File.Copy(TestEnv.Sample(f), Path.Combine(folder, f))
+        Next
+        ' Plate gets a threaded hole (Bracket has a body without one).
+        Dim plate = Path.Combine(folder, "Plate.ipt")
+        File.WriteAllText(plate, File.ReadAllText(plate).Replace("</InventorDocument>",
+            "<Body name=""Solid1""><ThreadedHole id=""h1"" x=""15"" y=""15"" diameter=""10"" thread=""M10"" /></Body></InventorDocument>"))
+        File.WriteAllText(Path.Combine(folder, "Design Data", "Eldevo", "Workcenters.xml"),
+            "<Workcenters>" &
+            "<Workcenter Name=""Steel"" Operator=""AND"" Type=""All"">" &
+            "<Item Property=""Material"" Condition=""0"" Value=""Steel"" /><Item Property=""Part Number"" Condition=""5"" Value=""SH-020"" /></Workcenter>" &
+            "<Workcenter Name=""Laser"" Operator=""OR"" Type=""Sheet Metal"">" &
+            "<Item Property=""Part Number"" Condition=""3"" Value=""XX"" /><Item Property=""Description"" Condition=""2"" Value=""3 mm"" /></Workcenter>" &
+            "</Workcenters>")
+        Dim app = NewApp(Nothing)
+        app.Documents.Open(Path.Combine(folder, "Frame.iam"), True)
+        Dim form = OpenFromRibbon(app)
+        Try
+            Application.DoEvents()
+            Dim tsCB0 = CType(Member(form, "tsCB0"), ToolStripComboBox)
+            Dim names = Function() Grid(form).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).OrderBy(Function(n) n).ToList()
+            tsCB0.ComboBox.SelectedValue = 5   ' Steel: material is Steel and part number is not SH-020
+            Assert.Equal("AllPartsGrid", Grid(form).Name)
+            Assert.Equal({"Bracket"}, names())
+            tsCB0.ComboBox.SelectedValue = 6   ' Laser: part number starts with XX or description ends with 3 mm
+            Assert.Equal("SheetMetalGrid", Grid(form).Name)
+            Assert.Equal({"Plate"}, names())
+            tsCB0.ComboBox.SelectedValue = 203 ' threaded sheet-metal parts
+            Assert.Equal({"Plate"}, names())
         Finally
             form.Close()
         End Try

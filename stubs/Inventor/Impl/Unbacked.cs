@@ -39,11 +39,8 @@ namespace Inventor.StandIn
 
     public partial class SheetMetalComponentDefinitionImpl
     {
-        public SheetMetalStyle ActiveSheetMetalStyle => throw new NotImplementedException();
         public new SheetMetalFeatures Features => throw new NotImplementedException();
         public iPartMember iPartMember => throw new NotImplementedException();
-        public UnfoldMethod UnfoldMethod { get => throw new NotImplementedException(); set => throw new NotImplementedException(); }
-        public UnfoldMethods UnfoldMethods => throw new NotImplementedException();
     }
 
     public partial class DesignProjectImpl
@@ -94,7 +91,6 @@ namespace Inventor.StandIn
     {
         public ReferencedOLEFileDescriptors ReferencedOLEFileDescriptors => throw new NotImplementedException();
         public SelectSet SelectSet => throw new NotImplementedException();
-        public stdole.IPictureDisp Thumbnail => throw new NotImplementedException();
     }
 
     public partial class CommandManagerImpl
