@@ -272,10 +272,8 @@ Partial Public Class frmSheetMetalExport
             'Find filename
             For i_row As Integer = 0 To dt2.Rows.Count - 1
                 'find oType in Excel
-                strPLname = dt2.Rows(i_row).Item(0).ToString
-                ' If no row matches, strPLname keeps the first column of the last row. "Parts
-                ' List" is returned only for an empty table or an error on the first row.
-                If strPLname = oType Then ' Code can be made faster by using sorted datatable
+                ' If no row matches, "Parts List" is returned.
+                If dt2.Rows(i_row).Item(0).ToString = oType Then ' Code can be made faster by using sorted datatable
                     'get filename for Partslist
                     strPLname = dt2.Rows(i_row).Item(1).ToString
                     Return strPLname

@@ -38,6 +38,8 @@ Partial Public Class frmSheetMetalExport
 
 
             Dim cellvalue As String = Nothing
+            ' A row whose part is not found has no document (not the previous row's).
+            Doc = Nothing
 
             For Each part In AllPartsList
 

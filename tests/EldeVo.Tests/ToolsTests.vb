@@ -1,0 +1,341 @@
+Imports System.IO
+Imports System.Reflection
+Imports Inventor.StandIn
+
+''' <summary>The Publish Tool's Tools menu, grid menus and the dialogs they open, on copies of the
+''' samples in a temporary folder.</summary>
+Public Class ToolsTests
+    Implements IDisposable
+
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "EldeVoTools" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly app As InventorApplication
+    Private form As Form
+
+    Public Sub New()
+        File.Delete(SettingsFile)
+        Directory.CreateDirectory(folder)
+        For Each f In {"Frame.iam", "Plate.ipt", "Bracket.ipt", "Shaft.ipt", "Bracket.idw"}
+            File.Copy(Sample(f), Path.Combine(folder, f), True)
+        Next
+        app = New InventorApplication() With {.MainWindow = New Form()}
+        app.Documents.Open(Path.Combine(folder, "Frame.iam"), True)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If form IsNot Nothing Then form.Close()
+        Environment.SetEnvironmentVariable("ELDEVO_VAULT", Nothing)
+        File.Delete(SettingsFile)
+        Directory.Delete(folder, True)
+    End Sub
+
+    ''' <summary>Clicks the ribbon's Publish Tool button and returns the export dialog.</summary>
+    Private Function OpenFromRibbon() As Form
+        StartAddIn(app)
+        app.CommandManagerImpl.Definitions.Find("EldeVo:PublishTool").Execute()
+        form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmSheetMetalExport")
+        Application.DoEvents()
+        Return form
+    End Function
+
+    Private Function Member(name As String) As Object
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+        Dim p = form.GetType().GetProperty(name, flags)
+        If p IsNot Nothing Then Return p.GetValue(form)
+        Return form.GetType().GetField(name, flags).GetValue(form)
+    End Function
+
+    Private ReadOnly Property Grid As DataGridView
+        Get
+            Return CType(Member("DataGridView1"), DataGridView)
+        End Get
+    End Property
+
+    Private Sub TickAll()
+        For Each r As DataGridViewRow In Grid.Rows
+            r.Cells(1).Value = True
+        Next
+    End Sub
+
+    ''' <summary>Runs the action; each modal dialog of the given type it opens is handed to
+    ''' answer, every other modal dialog is closed.</summary>
+    Private Shared Sub Answering(formType As String, answer As Action(Of Form), action As Action)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       If f.GetType().Name = formType Then
+                                           answer(f)
+                                       Else
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+        Finally
+            timer.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Function Click(button As String) As Action(Of Form)
+        Return Sub(f) CType(f.Controls.Find(button, True).Single(), Button).PerformClick()
+    End Function
+
+    ''' <summary>The value of a property in a saved document file, or Nothing.</summary>
+    Private Function SavedProperty(file As String, name As String) As String
+        Dim doc = XDocument.Load(Path.Combine(folder, file))
+        Return doc.Descendants("Property").Where(Function(p) p.@name = name).Select(Function(p) p.Value).FirstOrDefault()
+    End Function
+
+    <Fact>
+    Public Sub WriteQtyToIPropertySavesEachTickedPartsQuantity()
+        OpenFromRibbon()
+        Dim settings = Member("mySettings")
+        settings.QtyPropertyField = "Qty"
+        TickAll()
+        Answering("frmParameterStatus", Click("btnUpdateParameters"), Sub() CType(Member("tsmiQtyField"), ToolStripMenuItem).PerformClick())
+        Assert.Equal("2", SavedProperty("Bracket.ipt", "Qty"))
+        Assert.Equal("1", SavedProperty("Plate.ipt", "Qty"))
+        Assert.Null(SavedProperty("Shaft.ipt", "Qty"))
+    End Sub
+    ''' <summary>Right-clicks the cell as the user does (the current cell first).</summary>
+    Private Sub RightClick(row As Integer, column As Integer)
+        Grid.CurrentCell = Grid.Rows(row).Cells(column)
+        Dim rect = Grid.GetCellDisplayRectangle(column, row, False)
+        Dim args As New MouseEventArgs(MouseButtons.Right, 1, rect.X + rect.Width \ 2, rect.Y + rect.Height \ 2, 0)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Grid, {args})
+    End Sub
+
+    Private Function RowOf(name As String) As Integer
+        Return Grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = name).Index
+    End Function
+
+    <Fact>
+    Public Sub GridMenuOpensThePartsDrawing()
+        OpenFromRibbon()
+        RightClick(RowOf("Bracket"), 0)
+        Assert.Same(Member("cmsSheetMetal"), Grid.ContextMenuStrip)
+        Dim openDrawing = CType(Member("tsmiOpenDrawing"), ToolStripMenuItem)
+        Assert.True(openDrawing.Enabled)
+        Assert.False(CType(Member("tsmiCreateDrawing"), ToolStripMenuItem).Enabled)
+        openDrawing.PerformClick()
+        Assert.Contains(app.Documents.Cast(Of Inventor.Document), Function(d) d.FullFileName.EndsWith("Bracket.idw"))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureSortingKeepsTheChosenLevels()
+        OpenFromRibbon()
+        Answering("frmTableSort", Sub(f)
+                                      CType(f.Controls.Find("cboSortby1", True).Single(), ComboBox).SelectedValue = 6
+                                      CType(f.Controls.Find("rbnSortby1a", True).Single(), RadioButton).Checked = True
+                                      Click("btnOkSort")(f)
+                                  End Sub, Sub() CType(Member("tsmiDefaulSort"), ToolStripMenuItem).PerformClick())
+        CType(Member("btnCancel"), Button).PerformClick()
+        Assert.Equal("6;False", StoredSetting("SortingListSM"))
+    End Sub
+
+    <Fact>
+    Public Sub StartDialogModalIsStoredForTheNextStart()
+        OpenFromRibbon()
+        CType(Member("tsmiModal"), ToolStripMenuItem).PerformClick()
+        CType(Member("btnCancel"), Button).PerformClick()
+        Assert.Equal("True", StoredSetting("ShowModal"))
+    End Sub
+
+    Private Shared Function StoredSetting(name As String) As String
+        Return XDocument.Load(SettingsFile).Root.Element(name)?.Value
+    End Function
+
+    ''' <summary>Starts the tool as the add-in does, with the licence string given.</summary>
+    Private Function OpenWithLicense(license As String) As Form
+        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
+        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
+        tool.IV = app
+        tool.AssyPath = AddInFolder
+        tool.License = license
+        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
+        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
+        form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmSheetMetalExport")
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>Opens Tools and clicks the parts-list template of that name; the message boxes
+    ''' shown meanwhile are closed and their count returned.</summary>
+    Private Function ExportPartsList(template As String, target As String) As Integer
+        CType(Member("cboFlatPatternMap"), ComboBox).Text = target
+        CType(Member("TSDropDownButton1"), ToolStripDropDownButton).PerformClick()
+        Dim item = CType(Member("tsmiPartsListExcel"), ToolStripMenuItem).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = template)
+        Dim boxes As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                       boxes.Add(f)
+                                       f.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            item.PerformClick()
+        Finally
+            timer.Dispose()
+        End Try
+        Return boxes.Count
+    End Function
+
+    <Fact>
+    Public Sub PartsListToExcelFillsTheTemplateWithTheTickedRows()
+        OpenWithLicense("True;False")
+        Member("mySettings").CloseExcel = True
+        TickAll()
+        Dim target = Directory.CreateDirectory(Path.Combine(folder, "out")).FullName
+        ExportPartsList("Parts List", target)
+
+        Dim closedXml = Assembly.LoadFrom(Path.Combine(AddInFolder, "ClosedXML.dll"))
+        Dim book As Object = Activator.CreateInstance(closedXml.GetType("ClosedXML.Excel.XLWorkbook"), {Path.Combine(target, "Parts List FR-001.xlsx")})
+        Assert.Equal({"Parts List"}, CType(book.Worksheets, IEnumerable).Cast(Of Object).Select(Function(s) CStr(s.Name)))
+        Dim sheet As Object = book.Worksheet(1)
+        Assert.Equal("FR-001", CStr(sheet.Cell(2, 2).GetString()))
+        Dim rows = Enumerable.Range(5, 2).Select(Function(r) String.Join("|", Enumerable.Range(2, 7).Select(Function(c) CStr(sheet.Cell(r, c).GetString())))).OrderBy(Function(s) s)
+        Assert.Equal({"BR-100|Bracket 2 mm|Steel|2 mm|120 mm|80 mm|2", "PL-200|Plate 3 mm|Stainless Steel|3 mm|200 mm|100 mm|1"}, rows)
+        Assert.Equal({"1", "2"}, {CStr(sheet.Cell(5, 1).GetString()), CStr(sheet.Cell(6, 1).GetString())})
+        Assert.Equal("", CStr(sheet.Cell(7, 2).GetString()))
+    End Sub
+
+    <Fact>
+    Public Sub AnExcelTemplateThatCannotBeReadIsReportedOnceAndWritesNothing()
+        Dim designData = Directory.CreateDirectory(Path.Combine(folder, "DesignData")).FullName & Path.DirectorySeparatorChar
+        app.DesignDataPath = designData
+        Directory.CreateDirectory(Path.Combine(designData, "Eldevo"))
+        File.WriteAllText(Path.Combine(designData, "Eldevo", "Broken.xlsx"), "not a workbook")
+        OpenWithLicense("True;False")
+        Member("mySettings").CloseExcel = True
+        TickAll()
+        Dim target = Directory.CreateDirectory(Path.Combine(folder, "out")).FullName
+        ' Only "Excel template is not correct", no "export finished" after it.
+        Assert.Equal(1, ExportPartsList("Broken", target))
+        Assert.Empty(Directory.GetFiles(target))
+    End Sub
+
+    <Fact>
+    Public Sub SynchronizePartNumbersSetsTheFileNameAsPartNumber()
+        OpenFromRibbon()
+        Grid.Rows(RowOf("Plate")).Cells(1).Value = False
+        Grid.Rows(RowOf("Bracket")).Cells(1).Value = True
+        Answering("frmParameterStatus", Click("btnUpdateParameters"), Sub() CType(Member("tsmResetDisplayName"), ToolStripMenuItem).PerformClick())
+        Assert.Equal("Bracket", SavedProperty("Bracket.ipt", "Part Number"))
+        Assert.Equal("PL-200", SavedProperty("Plate.ipt", "Part Number"))
+    End Sub
+
+    <Fact>
+    Public Sub GridMenuDeletesThePartsDrawing()
+        OpenFromRibbon()
+        Dim row = RowOf("Bracket")
+        RightClick(row, 0)
+        Answering("MessageBoxForm", Sub(f) f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick(),
+                  Sub() CType(Member("tsmiDeleteDrawing"), ToolStripMenuItem).PerformClick())
+        Assert.False(File.Exists(Path.Combine(folder, "Bracket.idw")))
+        Assert.Null(Grid.Rows(row).Cells(10).Tag)
+    End Sub
+
+    <Fact>
+    Public Sub ToggleOpensAndClosesTheLargePreview()
+        OpenFromRibbon()
+        Dim toggle = CType(Member("btnToggle"), Button)
+        toggle.PerformClick()
+        Dim preview = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmThumbnailPreview")
+        Assert.True(preview.Visible)
+        toggle.PerformClick()
+        Assert.DoesNotContain(preview, Application.OpenForms.Cast(Of Form))
+    End Sub
+
+    <Fact>
+    Public Sub CreateFlatPatternExtentsAddsLengthAndWidthParameters()
+        OpenFromRibbon()
+        Answering("frmParameterStatus", Click("btnUpdateParameters"), Sub() CType(Member("tsmSetDim"), ToolStripMenuItem).PerformClick())
+        Dim bracket As Inventor.PartDocument = app.Documents.Cast(Of Inventor.Document).Single(Function(d) d.FullFileName.EndsWith("Bracket.ipt"))
+        Dim params = CType(bracket.ComponentDefinition.Parameters, IEnumerable).Cast(Of Inventor.Parameter).ToDictionary(Function(x) x.Name, Function(x) x.Expression)
+        Assert.Equal("120 mm", params("G_L"))
+        Assert.Equal("80 mm", params("XB"))
+    End Sub
+
+    <Fact>
+    Public Sub FlatPatternCheckSettingsFromTheFlatColumnMenu()
+        OpenFromRibbon()
+        RightClick(RowOf("Bracket"), 9)
+        Dim menu = CType(Member("cmsFlatPatternCheck"), ContextMenuStrip)
+        Assert.Same(menu, Grid.ContextMenuStrip)
+        Answering("frmSheetMetalCheck", Sub(f)
+                                            CType(f.Controls.Find("chkCheckFlatPattern2", True).Single(), CheckBox).Checked = True
+                                            Click("btnOk")(f)
+                                        End Sub, Sub() CType(menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Settings"), ToolStripMenuItem).PerformClick())
+        Assert.Equal("010000000", Member("mySettings").CheckFlatPattern)
+    End Sub
+
+    <Fact>
+    Public Sub ReadFromVaultMarksADrawingTheVaultHasNewer()
+        Dim vault = Directory.CreateDirectory(Path.Combine(folder, "Vault")).FullName
+        Environment.SetEnvironmentVariable("ELDEVO_VAULT", vault)
+        File.Copy(Path.Combine(folder, "Bracket.idw"), Path.Combine(vault, "Bracket.idw"))
+        File.SetLastWriteTimeUtc(Path.Combine(folder, "Bracket.idw"), Date.UtcNow.AddDays(-1))
+        app.DesignProjectManagerImpl.ActiveDesignProjectImpl.ProjectType = Inventor.MultiUserModeEnum.kVaultMode
+        OpenFromRibbon()
+        Dim readVault = CType(Member("btnReadVault"), CheckBox)
+        Assert.True(readVault.Enabled)
+        readVault.Checked = True
+        Dim drawing = Grid.Rows(RowOf("Bracket")).Cells(10)
+        Assert.StartsWith("!", CStr(drawing.Tag))
+        Assert.Contains("Newer file is available in Vault.", drawing.ToolTipText)
+    End Sub
+
+    <Fact>
+    Public Sub OpenDrawingOffersTheVaultsDrawingsOfAPartAndGetsTheChosenOne()
+        Dim vault = Directory.CreateDirectory(Path.Combine(folder, "Vault")).FullName
+        Environment.SetEnvironmentVariable("ELDEVO_VAULT", vault)
+        Dim plateDrawing = File.ReadAllText(Path.Combine(folder, "Bracket.idw")).Replace("Bracket.ipt", "Plate.ipt")
+        File.WriteAllText(Path.Combine(vault, "Plate-A.idw"), plateDrawing)
+        File.WriteAllText(Path.Combine(vault, "Plate-B.idw"), plateDrawing)
+        app.DesignProjectManagerImpl.ActiveDesignProjectImpl.ProjectType = Inventor.MultiUserModeEnum.kVaultMode
+        OpenFromRibbon()
+        CType(Member("btnReadVault"), CheckBox).Checked = True
+        RightClick(RowOf("Plate"), 0)
+        Answering("frmAssociatedDrawingFiles", Sub(f)
+                                                   Dim list = f.Controls.Find("lvwDrawings", True).OfType(Of ListView).Single()
+                                                   list.Items.Cast(Of ListViewItem).Single(Function(i) i.Text = "Plate-B.idw").Selected = True
+                                                   Click("btnOkFilter")(f)
+                                               End Sub, Sub() CType(Member("tsmiOpenDrawing"), ToolStripMenuItem).PerformClick())
+        Assert.True(File.Exists(Path.Combine(folder, "Plate-B.idw")))
+        Assert.False(File.Exists(Path.Combine(folder, "Plate-A.idw")))
+        Assert.Contains(app.Documents.Cast(Of Inventor.Document), Function(d) d.FullFileName.EndsWith("Plate-B.idw"))
+    End Sub
+
+    <Fact>
+    Public Sub KFactorMenuGivesThePartALinearUnfoldMethod()
+        Dim designData = Directory.CreateDirectory(Path.Combine(folder, "DesignData")).FullName & Path.DirectorySeparatorChar
+        app.DesignDataPath = designData
+        Directory.CreateDirectory(Path.Combine(designData, "Bend Tables"))
+        File.WriteAllText(Path.Combine(designData, "Bend Tables", "Linear.csv"), "Steel;0.38" & vbLf)
+        OpenWithLicense("True;False")
+        Dim row = RowOf("Bracket")
+        RightClick(row, 8)
+        Dim item = Grid.ContextMenuStrip.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Steel | [0.38]")
+        WithDialogsClosed(Sub() item.PerformClick())
+        Assert.Equal("0.38", CStr(Grid.Rows(row).Cells(8).Value))
+        Dim methods = XDocument.Load(Path.Combine(folder, "Bracket.ipt")).Root.Element("UnfoldMethods")
+        Assert.Equal("Steel", methods.@active)
+        Assert.Equal("0.38", methods.Elements("UnfoldMethod").Single(Function(m) m.@name = "Steel").@kFactor)
+    End Sub
+
+    <Fact>
+    Public Sub PrintDrawingOpensThePrintToolOnThePartsDrawing()
+        OpenFromRibbon()
+        RightClick(RowOf("Bracket"), 0)
+        Dim printedOn As String = Nothing
+        Answering("frmPrint", Sub(f)
+                                  printedOn = app.ActiveDocument.FullFileName
+                                  f.Close()
+                              End Sub, Sub() CType(Member("tsmiPrintDrawing"), ToolStripMenuItem).PerformClick())
+        Assert.EndsWith("Bracket.idw", printedOn)
+        Assert.DoesNotContain(app.Documents.Cast(Of Inventor.Document), Function(d) d.FullFileName.EndsWith("Bracket.idw"))
+    End Sub
+End Class
