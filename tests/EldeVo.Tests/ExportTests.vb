@@ -40,15 +40,7 @@ Public Class ExportTests
     Private Function Open(sample As String, Optional license As String = "True;False") As Form
         Dim app As New InventorApplication() With {.MainWindow = New Form()}
         app.Documents.Open(Path.Combine(_work, sample), True)
-        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
-        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
-        tool.IV = app
-        tool.AssyPath = AddInFolder
-        tool.License = license
-        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
-        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
-        _form = Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = "frmSheetMetalExport")
-        Application.DoEvents()
+        _form = StartPublishTool(app, license)
         Return _form
     End Function
 

@@ -24,18 +24,6 @@ Public Class PublishToolTests
         Return ExportDialog()
     End Function
 
-    ''' <summary>Starts the tool as the add-in does, with the licence string given.</summary>
-    Private Shared Function OpenWithLicense(app As InventorApplication, license As String) As Form
-        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
-        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
-        tool.IV = app
-        tool.AssyPath = AddInFolder
-        tool.License = license
-        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
-        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
-        Return ExportDialog()
-    End Function
-
     Private Shared Function Grid(form As Form) As DataGridView
         Return CType(form.GetType().GetProperty("DataGridView1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), DataGridView)
     End Function
@@ -72,10 +60,10 @@ Public Class PublishToolTests
     <Fact>
     Public Sub OnlyTheLicensedStringDropsTheLiteTitle()
         Dim app = NewApp("Frame.iam")
-        Dim form = OpenWithLicense(app, "False;False")
+        Dim form = StartPublishTool(app, "False;False")
         Assert.Equal("Publish Tool Lite - [Frame ]", form.Text)
         form.Close()
-        form = OpenWithLicense(app, "True;False")
+        form = StartPublishTool(app, "True;False")
         Assert.Equal("Publish Tool - [Frame ]", form.Text)
         form.Close()
     End Sub

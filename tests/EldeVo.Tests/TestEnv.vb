@@ -49,6 +49,21 @@ Public Module TestEnv
         End Try
     End Sub
 
+    ''' <summary>Starts the Publish Tool as the add-in's button does, with the licence string given,
+    ''' and returns its export dialog (modeless, as Config.ShowModal is off).</summary>
+    Public Function StartPublishTool(app As Inventor.Application, license As String) As Form
+        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
+        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
+        tool.IV = app
+        tool.AssyPath = AddInFolder
+        tool.License = license
+        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
+        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
+        Dim form = Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = "frmSheetMetalExport")
+        Application.DoEvents()
+        Return form
+    End Function
+
     Public Function StartAddIn(app As Inventor.Application) As Inventor.ApplicationAddInServer
         Dim assy = Assembly.LoadFrom(Path.Combine(AddInFolder, "InventorEldeVoCore.dll"))
         Dim addIn As Inventor.ApplicationAddInServer = Activator.CreateInstance(assy.GetType("InventorEldeVoCore.InventorEldeVo.StandardAddInServer"))
