@@ -583,13 +583,15 @@ Partial Public Class frmSheetMetalExport
 
 
         oPartDoc.Close(True)
+        ' The drawing column: 10 in the sheet-metal grid, 8 in the others.
+        Dim oColumnDwg As Integer = If(oTableLayout = 0, 10, 8)
         If fileExtension = ".dwg" Then
-            DataGridView1.Rows(i).Cells(10).Value = myIcons.GetIcon("InventorDwg")
+            DataGridView1.Rows(i).Cells(oColumnDwg).Value = myIcons.GetIcon("InventorDwg")
         Else
-            DataGridView1.Rows(i).Cells(10).Value = myIcons.GetIcon("InventorIDW")
+            DataGridView1.Rows(i).Cells(oColumnDwg).Value = myIcons.GetIcon("InventorIDW")
         End If
         ' The tag keeps the full drawing path, and the icon reflects the template type.
-        DataGridView1.Rows(i).Cells(10).Tag = IO.Path.GetDirectoryName(strBestandsnaam) + "\" + newOutputFileName
+        DataGridView1.Rows(i).Cells(oColumnDwg).Tag = IO.Path.GetDirectoryName(strBestandsnaam) + "\" + newOutputFileName
 
         Return False
 

@@ -281,7 +281,8 @@ Partial Public Class frmSheetMetalExport
             Case 2
                 iColumn = 4
         End Select
-        FindJobQuantity(tsmUpdateQty.Text, True, iColumn)
+        ' The drawings grid (layout 3) has no quantity column, so nothing is scaled there.
+        If oTableLayout <> 3 Then FindJobQuantity(tsmUpdateQty.Text, True, iColumn)
 
         ' Store JobNumber() and JobQuantity() into propertySet jobProperties and store the values in the properties
         Try

@@ -295,7 +295,7 @@ Partial Public Class frmSheetMetalExport
         For i As Integer = 0 To DataGridView1.RowCount - 1
             If Not CBool(DataGridView1.Rows(i).Cells(1).Value) Then Continue For
             Dim tag = DataGridView1.Rows(i).Cells(0).Tag
-            Dim fileName As String = If(TypeOf tag Is String(), CType(tag, String())(0), CStr(tag))
+            Dim fileName As String = If(TypeOf tag Is System.Collections.IList, CStr(tag(0)), CStr(tag))
             Dim rowDoc As Document = findDocByName(fileName)
             If rowDoc Is Nothing Then rowDoc = IV.Documents.Open(fileName, False)
             Dim row As Integer = i

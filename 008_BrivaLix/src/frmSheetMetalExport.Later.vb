@@ -23,18 +23,6 @@ Partial Public Class frmSheetMetalExport
         Return findIllegalChars(value)
     End Function
 
-    Public Function CreateSingleStandardDrawing(part As Object, row As Integer, singleDrawing As Boolean, template As String) As Boolean
-        Throw NotYet("Create Sheet Metal Drawings")
-    End Function
-
-    Public Sub AddOverallDim(sheet As Object)
-        Throw NotYet("Create Sheet Metal Drawings")
-    End Sub
-
-    Public Function CreatePartsList(drawing As Object, name As String) As Boolean
-        Throw NotYet("Create Sheet Metal Drawings")
-    End Function
-
     Public Sub ImportParts(folder As String)
         Throw NotYet("import parts")
     End Sub

@@ -312,6 +312,21 @@ Partial Public Class frmSheetMetalExport
         Return occs.Count - hidden
     End Function
 
+    ''' <summary>Column 0's Tag: the part's file, then each assembly that holds it directly (the
+    ''' active assembly for a top-level occurrence), each once; the Where Used menu lists these.</summary>
+    Private Function WhereUsed(part As Document) As List(Of String)
+        Dim list As New List(Of String) From {part.FullFileName}
+        Dim active As Document = IV.ActiveEditDocument
+        If active.DocumentType <> DocumentTypeEnum.kAssemblyDocumentObject Then Return list
+        Dim occs As ComponentOccurrencesEnumerator = CType(active, AssemblyDocument).ComponentDefinition.Occurrences.AllReferencedOccurrences(part)
+        For c As Integer = 1 To occs.Count
+            Dim parent As ComponentOccurrence = occs.Item(c).ParentOccurrence
+            Dim assy As String = If(parent Is Nothing, active.FullDocumentName, parent.ReferencedDocumentDescriptor.FullDocumentName)
+            If Not list.Contains(assy) Then list.Add(assy)
+        Next
+        Return list
+    End Function
+
     Private Shared Function PropText(doc As Document, setId As String, name As String) As String
         Try
             Return CStr(doc.PropertySets.Item(setId).Item(name).Value)
@@ -349,7 +364,7 @@ Partial Public Class frmSheetMetalExport
             Dim r = DataGridView1.Rows.Add()
             With DataGridView1.Rows(r)
                 .Cells(0).Value = Path.GetFileNameWithoutExtension(part.FullFileName)
-                .Cells(0).Tag = {part.FullFileName, part.FullDocumentName}
+                .Cells(0).Tag = WhereUsed(part)
                 .Cells(1).Value = False
                 .Cells(2).Value = PropText(part, SummarySet, "Revision Number")
                 .Cells(3).Value = item
@@ -388,7 +403,7 @@ Partial Public Class frmSheetMetalExport
             Dim r = DataGridView1.Rows.Add()
             With DataGridView1.Rows(r)
                 .Cells(0).Value = Path.GetFileNameWithoutExtension(part.FullFileName)
-                .Cells(0).Tag = {part.FullFileName, part.FullDocumentName}
+                .Cells(0).Tag = WhereUsed(part)
                 .Cells(1).Value = Not isLibrary
                 .Cells(2).Value = PropText(part, DesignSet, "Description")
                 .Cells(3).Value = PropText(part, SummarySet, "Revision Number")

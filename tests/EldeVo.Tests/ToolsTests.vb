@@ -338,4 +338,98 @@ Public Class ToolsTests
         Assert.EndsWith("Bracket.idw", printedOn)
         Assert.DoesNotContain(app.Documents.Cast(Of Inventor.Document), Function(d) d.FullFileName.EndsWith("Bracket.idw"))
     End Sub
+
+    ''' <summary>Copies the samples' Design Data (layer configuration, drawing template) beside the
+    ''' copied samples and adds the setting to the configuration "Default", as the settings
+    ''' dialog saves it.</summary>
+    Private Sub UseDesignData(setting As XElement)
+        Dim source = Sample("Design Data")
+        For Each f In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
+            Dim target = Path.Combine(folder, "Design Data", f.Substring(source.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(target))
+            File.Copy(f, target, True)
+        Next
+        Dim layers = Path.Combine(folder, "Design Data", "Eldevo", "DXFlayers.xml")
+        Dim xml = XDocument.Load(layers)
+        xml.Root.Element("Default").Add(setting)
+        xml.Save(layers)
+    End Sub
+
+    Private Sub UseDrawingTemplate(config As String)
+        UseDesignData(<DrawingTemplate Type="SheetMetal" File="Standard.idw" Config=<%= config %>/>)
+    End Sub
+
+    <Fact>
+    Public Sub CreateSheetMetalDrawingsDrawsEachTickedPartThatHasNone()
+        UseDrawingTemplate("Flat Pattern")
+        File.Delete(Path.Combine(folder, "Bracket.idw"))
+        OpenFromRibbon()
+        Dim settings = Member("mySettings")
+        settings.CreateBendLines = True
+        settings.PartsListSheetMetalInsert = True
+        settings.PartsListSheetMetal = "Parts List"
+        TickAll()
+        Answering("frmParameterStatus", Click("btnUpdateParameters"), Sub() CType(Member("tsmiCreateDrawings"), ToolStripMenuItem).PerformClick())
+        For Each part In {"Bracket", "Plate"}
+            Dim sheet = XDocument.Load(Path.Combine(folder, part & ".idw")).Root.Element("Sheet")
+            Assert.Equal("A3", sheet.@size)
+            Assert.NotNull(sheet.Element("Border"))
+            Assert.Equal({"Unfolded View|FlatPattern", "ISO View|IsoTopRight", "Front View|Front"}, sheet.Elements("View").Select(Function(v) v.@name & "|" & v.@orientation))
+            Assert.All(sheet.Elements("View"), Sub(v) Assert.Equal(part & ".ipt", v.@model))
+            Assert.EndsWith(part & ".idw", CStr(Grid.Rows(RowOf(part)).Cells(10).Tag))
+        Next
+        Dim bracket = XDocument.Load(Path.Combine(folder, "Bracket.idw")).Root.Element("Sheet")
+        Assert.Equal({"Unfolded View|UP 90° R 2 mm"}, bracket.Elements("BendNote").Select(Function(n) n.@view & "|" & n.@text))
+        Assert.Equal({"120 x 80 mm"}, bracket.Elements("GeneralNote").Select(Function(n) n.@text))
+        Assert.Equal({"Unfolded View|Parts List"}, bracket.Elements("PartsList").Select(Function(n) n.@view & "|" & n.@style))
+    End Sub
+
+    <Fact>
+    Public Sub CreateDrawingFromTheGridMenuWithTheStandardConfigurationDrawsTheRowsPart()
+        UseDrawingTemplate("Standard")
+        OpenFromRibbon()
+        RightClick(RowOf("Plate"), 0)
+        CType(Member("tsmiCreateDrawing"), ToolStripMenuItem).PerformClick()
+        Dim sheet = XDocument.Load(Path.Combine(folder, "Plate.idw")).Root.Element("Sheet")
+        Assert.Equal({"Front View|Front", "ISO View|IsoTopRight"}, sheet.Elements("View").Select(Function(v) v.@name & "|" & v.@orientation))
+        Assert.Contains(app.Documents.Cast(Of Inventor.Document), Function(d) d.FullFileName.EndsWith("Plate.idw"))
+    End Sub
+
+    <Fact>
+    Public Sub WhereUsedListsTheAssemblyThatHoldsThePart()
+        OpenFromRibbon()
+        RightClick(RowOf("Bracket"), 0)
+        Dim whereUsed = CType(Member("tsmiWhereUsed"), ToolStripMenuItem)
+        Assert.True(whereUsed.Enabled)
+        Assert.Equal({"Frame.iam"}, whereUsed.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateJobQuantityScalesTheQuantitiesAndStoresTheJobNumber()
+        UseDesignData(<JobSettings ShowOnTop="True" JobNumber="Project"/>)
+        OpenWithLicense("True;False")
+        Dim jobNumber = CType(Member("tsmJobNumber"), ToolStripItem)
+        Assert.Equal("P-2024-01", jobNumber.Text)
+        jobNumber.Text = "P-2024-07"
+        Dim update = CType(Member("tsbUpdateQty"), ToolStripItem)
+        Assert.False(update.Enabled)
+        CType(Member("tsmUpdateQty"), ToolStripItem).Text = "3"
+        Assert.True(update.Enabled)
+        update.PerformClick()
+        Assert.Equal({6, 3}, {CInt(Grid.Rows(RowOf("Bracket")).Cells(4).Value), CInt(Grid.Rows(RowOf("Plate")).Cells(4).Value)})
+        Dim frame = app.Documents.Cast(Of Inventor.Document).Single(Function(d) d.FullFileName.EndsWith("Frame.iam"))
+        Assert.Equal("P-2024-07", CStr(frame.PropertySets.Item("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").Item("Project").Value))
+        Assert.EndsWith("[Frame P-2024-07]", form.Text)
+        Assert.False(update.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateJobQuantityLeavesTheDrawingsGridAlone()
+        OpenWithLicense("True;False")
+        CType(Member("tsCB0"), ToolStripComboBox).ComboBox.SelectedValue = 202
+        Assert.Equal(3, CInt(Member("oTableLayout")))
+        CType(Member("tsmUpdateQty"), ToolStripItem).Text = "3"
+        CType(Member("tsbUpdateQty"), ToolStripItem).PerformClick()
+        Assert.Equal({"Bracket.idw"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+    End Sub
 End Class

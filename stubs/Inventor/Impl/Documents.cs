@@ -97,7 +97,8 @@ namespace Inventor.StandIn
             return Find(fullFileName) ?? DocumentReader.Read(_app, fullFileName, skipUnresolved);
         }
 
-        /// <summary>A new, empty, unsaved document (the template is not read).</summary>
+        /// <summary>A new, unsaved document; a drawing gets its template's sheets (DocumentReader.ReadTemplate),
+        /// other documents start empty (their template is not read).</summary>
         public Document Add(DocumentTypeEnum DocumentType, string TemplateFileName = "", bool CreateVisible = true)
         {
             _newCount++;
@@ -111,6 +112,7 @@ namespace Inventor.StandIn
             }
             doc.OpenedExplicitly = true;
             doc.Xml = new XElement("InventorDocument");
+            if (doc is DrawingDocumentImpl && !string.IsNullOrEmpty(TemplateFileName)) DocumentReader.ReadTemplate(doc, TemplateFileName);
             List.Add(doc);
             if (CreateVisible) _app.SetActiveDocument(doc);
             return doc;

@@ -5,17 +5,6 @@ using System;
 
 namespace Inventor.StandIn
 {
-    public partial class SheetImpl
-    {
-        public Border Border => throw new NotImplementedException();
-        public DrawingNotes DrawingNotes => throw new NotImplementedException();
-    }
-
-    public partial class DrawingViewsImpl
-    {
-        public DrawingView AddBaseView(Document Model, Point2d Position, double Scale, ViewOrientationTypeEnum ViewOrientation, DrawingViewStyleEnum ViewStyle, object ModelViewName = null, object ArbitraryCamera = null, NameValueMap AdditionalOptions = null) => throw new NotImplementedException();
-    }
-
     public partial class InventorApplication
     {
         public ColorScheme ActiveColorScheme => throw new NotImplementedException();
@@ -51,11 +40,6 @@ namespace Inventor.StandIn
     public partial class TransientObjectsImpl
     {
         public EdgeCollection CreateEdgeCollection() => throw new NotImplementedException();
-    }
-
-    public partial class DrawingViewImpl
-    {
-        public DrawingCurvesEnumerator DrawingCurves => throw new NotImplementedException();
     }
 
     public partial class FlatPatternImpl
