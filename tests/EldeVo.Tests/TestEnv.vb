@@ -33,12 +33,17 @@ Public Module TestEnv
         End Get
     End Property
 
-    ''' <summary>Runs the action and closes each dialog the code shows modally meanwhile.</summary>
-    Public Sub WithDialogsClosed(action As Action)
+    ''' <summary>Runs the action and closes each dialog the code shows modally meanwhile; a dialog of the
+    ''' given type is handed to answer instead.</summary>
+    Public Sub WithDialogsClosed(action As Action, Optional formType As String = Nothing, Optional answer As Action(Of Form) = Nothing)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                       f.Close()
+                                       If f.GetType().Name = formType Then
+                                           answer(f)
+                                       Else
+                                           f.Close()
+                                       End If
                                    Next
                                End Sub
         timer.Start()

@@ -59,22 +59,7 @@ Public Class ToolsTests
     ''' <summary>Runs the action; each modal dialog of the given type it opens is handed to
     ''' answer, every other modal dialog is closed.</summary>
     Private Shared Sub Answering(formType As String, answer As Action(Of Form), action As Action)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                       If f.GetType().Name = formType Then
-                                           answer(f)
-                                       Else
-                                           f.Close()
-                                       End If
-                                   Next
-                               End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Dispose()
-        End Try
+        WithDialogsClosed(action, formType, answer)
     End Sub
 
     Private Shared Function Click(button As String) As Action(Of Form)
@@ -148,15 +133,7 @@ Public Class ToolsTests
 
     ''' <summary>Starts the tool as the add-in does, with the licence string given.</summary>
     Private Function OpenWithLicense(license As String) As Form
-        Dim assy = Assembly.Load(File.ReadAllBytes(Path.Combine(AddInFolder, "BrivaLix.dll")))
-        Dim tool As Object = Activator.CreateInstance(assy.GetType("BrivaLix.clsDefaultClass"))
-        tool.IV = app
-        tool.AssyPath = AddInFolder
-        tool.License = license
-        tool.CommonFilesPath = Path.Combine(RepoRoot, "out", "common-files")
-        tool.GetType().GetMethod("StartPublishTool").Invoke(tool, Nothing)
-        form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmSheetMetalExport")
-        Application.DoEvents()
+        form = StartPublishTool(app, license)
         Return form
     End Function
 
