@@ -31,6 +31,13 @@ Public Class TalvoVoTests
     End Sub
 
     Private Shared Sub CleanRegistry()
+        ' Mono writes a changed key to disk a few seconds later; write it now, or a key that an
+        ' earlier test's add-in start changed comes back after it is deleted here.
+        For Each name In {ToolKey, BatchKey, EldeVoKey}
+            Using k = Registry.CurrentUser.OpenSubKey(name)
+                k?.Flush()
+            End Using
+        Next
         Registry.CurrentUser.DeleteSubKeyTree(ToolKey, False)
         Registry.CurrentUser.DeleteSubKeyTree(BatchKey, False)
         Using k = Registry.CurrentUser.OpenSubKey(EldeVoKey, True)
