@@ -420,15 +420,7 @@ Partial Public Class frmSheetMetalExport
     ''' </summary>
     Function CreateSingleSheetMetalDrawing(ByVal strBestandsnaam As String, ByVal i As Integer, ByVal bSingleDrawing As Boolean, ByVal oTMP As String) As Boolean
 
-        Dim oFullTemplatePath As String = ""
-
-        ' A template path overridden in the active project takes precedence over the application
-        ' option.
-        If oDesignProjectMgr.ActiveDesignProject.TemplatesPathOverridden Then
-            oFullTemplatePath = oDesignProjectMgr.ActiveDesignProject.TemplatesPath
-        Else
-            oFullTemplatePath = Me.IV.FileOptions.TemplatesPath
-        End If
+        Dim oFullTemplatePath As String = TemplatesFolder()
 
         If Not IO.File.Exists(IO.Path.Combine(oFullTemplatePath, oTMP)) Then
 
@@ -462,13 +454,8 @@ Partial Public Class frmSheetMetalExport
         ' The drawing is named after the part and takes the template's extension. It is saved next
         ' to the part, so C:\P\Bracket.ipt with A3.dwg gives C:\P\Bracket.dwg.
         Dim newOutputFileName As String = IO.Path.GetFileNameWithoutExtension(strBestandsnaam) + fileExtension
-        Dim oDrawDoc As DrawingDocument = Nothing
-        Try
-            oDrawDoc = Me.IV.Documents.Add(DocumentTypeEnum.kDrawingDocumentObject, IO.Path.Combine(oFullTemplatePath, oTMP), True)
-        Catch ex As Exception
-            MsgBox("Drawing template could not be opened." + vbNewLine + "The cause is probably a version incompatibility.")
-            Return False
-        End Try
+        Dim oDrawDoc As DrawingDocument = NewDrawingFromTemplate(IO.Path.Combine(oFullTemplatePath, oTMP))
+        If oDrawDoc Is Nothing Then Return False
 
         Dim oSheets As Sheet = oDrawDoc.ActiveSheet
 

@@ -7,6 +7,26 @@ Imports Inventor
 Partial Public Class frmSheetMetalExport
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>The drawing templates folder: the active project's when it overrides the
+    ''' application option, else the application option.</summary>
+    Private Function TemplatesFolder() As String
+        If oDesignProjectMgr.ActiveDesignProject.TemplatesPathOverridden Then
+            Return oDesignProjectMgr.ActiveDesignProject.TemplatesPath
+        End If
+        Return Me.IV.FileOptions.TemplatesPath
+    End Function
+
+    ''' <summary>A new drawing from the template file; Nothing, after saying so, when the template
+    ''' cannot be opened.</summary>
+    Private Function NewDrawingFromTemplate(template As String) As DrawingDocument
+        Try
+            Return Me.IV.Documents.Add(DocumentTypeEnum.kDrawingDocumentObject, template, True)
+        Catch ex As Exception
+            MsgBox("Drawing template could not be opened." + vbNewLine + "The cause is probably a version incompatibility.")
+            Return Nothing
+        End Try
+    End Function
+
     ''' <summary>
     ''' A drawing of the part from the template oTMP (in the templates folder, as for the
     ''' sheet-metal drawing): a front view and an iso view at scale 1, saved beside the part
@@ -14,12 +34,7 @@ Partial Public Class frmSheetMetalExport
     ''' and the path. False when the template is missing or cannot be opened.
     ''' </summary>
     Public Function CreateSingleStandardDrawing(ByVal strBestandsnaam As String, ByVal i As Integer, ByVal bSingleDrawing As Boolean, ByVal oTMP As String) As Boolean
-        Dim oFullTemplatePath As String
-        If oDesignProjectMgr.ActiveDesignProject.TemplatesPathOverridden Then
-            oFullTemplatePath = oDesignProjectMgr.ActiveDesignProject.TemplatesPath
-        Else
-            oFullTemplatePath = Me.IV.FileOptions.TemplatesPath
-        End If
+        Dim oFullTemplatePath As String = TemplatesFolder()
         If Not IO.File.Exists(IO.Path.Combine(oFullTemplatePath, oTMP)) Then
             MessageBox.Show(CStr(lng("Template does not exist")), strAppName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
@@ -27,13 +42,8 @@ Partial Public Class frmSheetMetalExport
 
         Dim fileExtension = IO.Path.GetExtension(oTMP)
         Dim newOutputFileName As String = IO.Path.GetFileNameWithoutExtension(strBestandsnaam) + fileExtension
-        Dim oDrawDoc As DrawingDocument = Nothing
-        Try
-            oDrawDoc = Me.IV.Documents.Add(DocumentTypeEnum.kDrawingDocumentObject, IO.Path.Combine(oFullTemplatePath, oTMP), True)
-        Catch ex As Exception
-            MsgBox("Drawing template could not be opened." + vbNewLine + "The cause is probably a version incompatibility.")
-            Return False
-        End Try
+        Dim oDrawDoc As DrawingDocument = NewDrawingFromTemplate(IO.Path.Combine(oFullTemplatePath, oTMP))
+        If oDrawDoc Is Nothing Then Return False
         If bSingleDrawing = True Then
             lblProgressExport.Text = lng("Processing") & ": " & System.IO.Path.GetPathRoot(strBestandsnaam) & "....\" & newOutputFileName
         End If
