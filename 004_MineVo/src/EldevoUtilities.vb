@@ -38,30 +38,30 @@ Public Module EldevoUtilities
         ''' </summary>
         Public Function RemainingDays() As String
             regVersion = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\EldeVo\\" & _App, False)
+            Using regVersion
 
-
-            If Not regVersion Is Nothing Then
-                Dim additionalSeconds As Integer = regVersion.GetValue("Version") + (30 * 24 * 3600)
-                Dim secondsSincePublicationDate As Integer = (Now.Subtract(New DateTime(1970, 1, 1)).Ticks / 10000000)
-                Dim Days As Integer
-                ' A missing licenseKey means trial. With a key, a past expiresAt gives a negative
-                ' day count instead of an expired message.
-                If CStr(regVersion.GetValue("licenseKey")) Is Nothing Then
-                    Days = (additionalSeconds - secondsSincePublicationDate) / 86400
-                    If Days >= 0 Then
-                        Return "Trial expires in " & Days & " days"
+                If Not regVersion Is Nothing Then
+                    Dim additionalSeconds As Integer = regVersion.GetValue("Version") + (30 * 24 * 3600)
+                    Dim secondsSincePublicationDate As Integer = (Now.Subtract(New DateTime(1970, 1, 1)).Ticks / 10000000)
+                    Dim Days As Integer
+                    ' A missing licenseKey means trial. With a key, a past expiresAt gives a negative
+                    ' day count instead of an expired message.
+                    If CStr(regVersion.GetValue("licenseKey")) Is Nothing Then
+                        Days = (additionalSeconds - secondsSincePublicationDate) / 86400
+                        If Days >= 0 Then
+                            Return "Trial expires in " & Days & " days"
+                        Else
+                            Return "Trial Expired"
+                        End If
                     Else
-                        Return "Trial Expired"
+                        Days = (Convert.ToDateTime(regVersion.GetValue("expiresAt")).Date - _dateNow.Date).Days
+                        Return "License expires in " & Days & " days"
                     End If
                 Else
-                    Days = (Convert.ToDateTime(regVersion.GetValue("expiresAt")).Date - _dateNow.Date).Days
-                    Return "License expires in " & Days & " days"
+                    Return "No License"
+
                 End If
-            Else
-                Return "No License"
-
-            End If
-
+            End Using
         End Function
     End Class
 

@@ -11,8 +11,10 @@ Public Class TalvoVoTests
     Implements IDisposable
 
     Private Const EldeVoKey As String = "SOFTWARE\EldeVo"
-    Private Const ToolKey As String = "SOFTWARE\EldeVo\Publish Tool"
-    Private Const BatchKey As String = "SOFTWARE\EldeVo\Publish Tool Batch"
+    ' Named as the program names them: Mono caches an open key's values under the name it was
+    ' opened with, and a key deleted under another name would still be read from that cache.
+    Private Const ToolKey As String = "SOFTWARE\\EldeVo\\Publish Tool"
+    Private Const BatchKey As String = "SOFTWARE\\EldeVo\\Publish Tool Batch"
     Private ReadOnly _settingsBefore As Byte()
 
     Public Sub New()
@@ -31,13 +33,6 @@ Public Class TalvoVoTests
     End Sub
 
     Private Shared Sub CleanRegistry()
-        ' Mono writes a changed key to disk a few seconds later; write it now, or a key that an
-        ' earlier test's add-in start changed comes back after it is deleted here.
-        For Each name In {ToolKey, BatchKey, EldeVoKey}
-            Using k = Registry.CurrentUser.OpenSubKey(name)
-                k?.Flush()
-            End Using
-        Next
         Registry.CurrentUser.DeleteSubKeyTree(ToolKey, False)
         Registry.CurrentUser.DeleteSubKeyTree(BatchKey, False)
         Using k = Registry.CurrentUser.OpenSubKey(EldeVoKey, True)
