@@ -637,7 +637,8 @@ Partial Public Class frmSheetMetalExport
         Dim processInfo As ProcessStartInfo = New ProcessStartInfo("net.exe", String.Join(" ", quoted))
         processInfo.CreateNoWindow = True
         processInfo.UseShellExecute = False
-        processInfo.WorkingDirectory = "C:\"
+        ' The root of the temp folder's drive (C:\ on Windows); a drive letter names no folder under Mono.
+        processInfo.WorkingDirectory = Path.GetPathRoot(Path.GetTempPath())
 
         Dim p As Process = Process.Start(processInfo)
         p.WaitForExit(timeout)

@@ -106,13 +106,16 @@ Public Class ExportTests
 
     <Fact>
     Public Sub TheBomExportsToXml()
+        ' The share of the XMLoutput setting, mapped with net.exe (stubs/Explorer, on PATH as the README starts the host).
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(RepoRoot, "stubs", "Explorer") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Dim share = Directory.CreateDirectory(Path.Combine(_work, "share")).FullName
         Dim before = Directory.GetFiles(Path.GetTempPath(), "Frame*.xml")
         Dim form = Open("Frame.iam")
         Export(form, 2, "rbnExportBOM_XML", "Bracket", "Plate")
-        ' Built in the temp folder; copying it to the share (net use) fails here and is reported.
+        ' Built in the temp folder, then copied to the share under the same name.
         Dim file = Directory.GetFiles(Path.GetTempPath(), "Frame*.xml").Except(before).Single()
         Try
-            Dim xml = XDocument.Load(file)
+            Dim xml = XDocument.Load(Directory.GetFiles(share).Single(Function(f) Path.GetFileName(f) = Path.GetFileName(file)))
             ' The main document first, then a Part a ticked row.
             Dim parts = xml.Root.Element("Parts").Elements("Part").Select(Function(p) p.Element("PartNumber").Value).ToList()
             Assert.Equal("FR-001", parts(0))
