@@ -241,7 +241,7 @@ Partial Public Class frmSheetMetalExport
         System.Diagnostics.Process.Start(New ProcessStartInfo("https://www.help.example") With {.UseShellExecute = True})
     End Sub
 
-    Private Sub tsmiSettings_Click(sender As Object, e As EventArgs) Handles tsmiSettings.Click
+    Private Sub tsmiSettings_Click(sender As Object, e As EventArgs) Handles tsmiSettings.Click, btnSettings.Click
         ' Create an instance of the second form.
         Dim settingsForm As New frmSheetMetalSettings
         settingsForm.IV = Me.IV

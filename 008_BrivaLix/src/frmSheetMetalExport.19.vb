@@ -305,6 +305,9 @@ Partial Public Class frmSheetMetalExport
 	Private Sub tsmiOverwriteFiles_Click(sender As Object, e As EventArgs) Handles tsmiOverwriteFiles.Click
 		mySettings.OverwriteDXF = tsmiOverwriteFiles.Checked
 	End Sub
+	Private Sub tsmiFindInWindow_Click(sender As Object, e As EventArgs) Handles tsmiFindInWindow.Click
+		mySettings.FindInWindow = tsmiFindInWindow.Checked
+	End Sub
 	Private Sub tsmiModelStates_Click(sender As Object, e As EventArgs)
 		If tsmiModelStates.Checked = True Then
 			tsmiModelStates.Checked = True

@@ -2,7 +2,8 @@
 // the documents named on the command line (the last one is active), loads the add-in from
 // ..\EldeVo\InventorEldeVoCore.dll (beside this exe's folder), activates it, and shows one window
 // with the active document's ribbon: each panel's command and slide-out controls as buttons whose
-// click raises the definition's OnExecute. File > Open / Save; Save raises the save events.
+// click raises the definition's OnExecute. File > Open / Save; Save raises the save events. The
+// status line shows the active document's selection.
 using System;
 using System.Drawing;
 using System.IO;
@@ -86,6 +87,7 @@ namespace InventorHost
             Controls.Add(menu);
             MainMenuStrip = menu;
             app.ActiveDocumentChanged += (s, e) => BuildRibbon();
+            app.SelectionChanged += (s, e) => _status.Text = StatusText();
         }
 
         private void OpenDocument()
@@ -100,7 +102,7 @@ namespace InventorHost
         {
             var ribbon = _app.UserInterfaceManagerImpl.RibbonFor(_app.ActiveDocumentImpl);
             Text = _app.Caption;
-            _status.Text = "Ribbon: " + ribbon.Name + "   Open: " + string.Join(", ", _app.DocumentsImpl.VisibleDocuments.Select(d => d.DisplayName));
+            _status.Text = StatusText();
             _ribbon.SuspendLayout();
             _ribbon.Controls.Clear();
             foreach (var tab in ribbon.Tabs)
@@ -114,6 +116,17 @@ namespace InventorHost
                     _ribbon.Controls.Add(box);
                 }
             _ribbon.ResumeLayout();
+        }
+
+        /// <summary>The active document's ribbon, the open documents and the active document's selection.</summary>
+        private string StatusText()
+        {
+            string text = "Ribbon: " + _app.UserInterfaceManagerImpl.RibbonFor(_app.ActiveDocumentImpl).Name
+                + "   Open: " + string.Join(", ", _app.DocumentsImpl.VisibleDocuments.Select(d => d.DisplayName));
+            var selected = _app.ActiveDocumentImpl?.SelectSetImpl.Items;
+            if (selected != null && selected.Count > 0)
+                text += "   Selected: " + string.Join(", ", selected.Select(o => (o as ComponentOccurrenceImpl)?.Name ?? o.GetType().Name));
+            return text;
         }
 
         private Button MakeButton(ButtonDefinitionImpl def, bool slideout)

@@ -135,6 +135,29 @@ Public Class PublishToolTests
     End Sub
 
     <Fact>
+    Public Sub HighlightInWindowSelectsTheRowsOccurrencesInTheAssembly()
+        Dim app = NewApp("Frame.iam")
+        Dim form = OpenFromRibbon(app)
+        Try
+            Application.DoEvents()
+            Dim highlight = CType(Member(form, "tsmiFindInWindow"), ToolStripMenuItem)
+            Dim dgv = Grid(form)
+            For Each ticked In {True, False}
+                If highlight.Checked <> ticked Then highlight.PerformClick()
+                app.ActiveDocumentImpl.SelectSetImpl.Clear()
+                For Each name In {"Plate", "Bracket"}
+                    dgv.CurrentCell = dgv.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = name).Cells(0)
+                    Application.DoEvents()
+                Next
+                Dim selected = app.ActiveDocumentImpl.SelectSetImpl.Items.Select(Function(o) CType(o, ComponentOccurrenceImpl).Name)
+                Assert.Equal(If(ticked, {"Bracket:1", "Bracket:2"}, {}), selected)
+            Next
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WorkCentresFilterTheGridByTheirConditions()
         Dim folder = Path.Combine(Path.GetTempPath(), "PublishToolWorkCentres")
         If Directory.Exists(folder) Then Directory.Delete(folder, True)

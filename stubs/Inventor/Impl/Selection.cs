@@ -10,6 +10,9 @@
 // user pressing Esc would.
 //
 // Dockable windows: AddChild takes a tool's window; the dockable window's Visible shows and hides it.
+//
+// Select sets: what the code selects in a document is kept in its SelectSet; the application
+// raises SelectionChanged, and the host shows the active document's selection.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -202,5 +205,30 @@ namespace Inventor.StandIn
                 if (Child != null && !Child.IsDisposed) Child.Visible = value && !Deleted;
             }
         }
+    }
+
+    public partial class DocumentImpl
+    {
+        private SelectSetImpl _selectSet;
+        public SelectSetImpl SelectSetImpl => _selectSet ?? (_selectSet = new SelectSetImpl(Application));
+        public SelectSet SelectSet => SelectSetImpl;
+    }
+
+    public partial class InventorApplication
+    {
+        /// <summary>Raised when a document's selection changed (the host shows it).</summary>
+        public event EventHandler SelectionChanged;
+        internal void OnSelectionChanged() => SelectionChanged?.Invoke(this, EventArgs.Empty);
+    }
+
+    public partial class SelectSetImpl : SelectSet
+    {
+        private readonly InventorApplication _app;
+        public SelectSetImpl(InventorApplication app) { _app = app; }
+        public List<object> Items { get; } = new List<object>();
+
+        public void Clear() { Items.Clear(); _app.OnSelectionChanged(); }
+        public void Select(object Entity) { Items.Add(Entity); _app.OnSelectionChanged(); }
+        public void SelectMultiple(ObjectCollection Entities) { Items.AddRange(Entities.Cast<object>()); _app.OnSelectionChanged(); }
     }
 }

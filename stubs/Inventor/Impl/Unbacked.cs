@@ -74,7 +74,6 @@ namespace Inventor.StandIn
     public partial class DocumentImpl
     {
         public ReferencedOLEFileDescriptors ReferencedOLEFileDescriptors => throw new NotImplementedException();
-        public SelectSet SelectSet => throw new NotImplementedException();
     }
 
     public partial class CommandManagerImpl
