@@ -174,4 +174,38 @@ Public Class ExportTests
         Export(form, 0, "rbnExportOptionsDXF")
         Assert.Empty(Directory.GetFiles(_out))
     End Sub
+
+    <Fact>
+    Public Sub SaveToFavoritesListsTheFolderAndRemoveTakesItOut()
+        Dim favorites = Path.Combine(Path.GetDirectoryName(SettingsFile), "FavoriteLocations.txt")
+        File.Delete(favorites)
+        ' The folder box's menu, opened as a right-click opens it.
+        Dim openMenu = Sub(form As Form)
+                           Dim menu = Ctl(Of ContextMenuStrip)(form, "cmsCustomLocations")
+                           menu.Show(Ctl(Of ComboBox)(form, "cboFlatPatternMap"), Point.Empty)
+                           menu.Close()
+                       End Sub
+        Try
+            Dim form = Open("Frame.iam")
+            Ctl(Of ComboBox)(form, "cboFlatPatternMap").Text = _out
+            openMenu(form)
+            Ctl(Of ToolStripMenuItem)(form, "cmsiAddToFile").PerformClick()
+            Assert.Equal({_out}, File.ReadAllLines(favorites))
+            ' The next dialog's drop-down lists it; chosen, it can be removed and not saved again.
+            form.Close()
+            form = Open("Frame.iam")
+            Dim folderBox = Ctl(Of ComboBox)(form, "cboFlatPatternMap")
+            folderBox.DroppedDown = True
+            folderBox.DroppedDown = False
+            Assert.Equal({_out}, folderBox.Items.Cast(Of String))
+            folderBox.SelectedIndex = 0
+            openMenu(form)
+            Assert.True(Ctl(Of ToolStripMenuItem)(form, "cmsiDeleteFromFile").Enabled)
+            Assert.False(Ctl(Of ToolStripMenuItem)(form, "cmsiAddToFile").Enabled)
+            Ctl(Of ToolStripMenuItem)(form, "cmsiDeleteFromFile").PerformClick()
+            Assert.Empty(File.ReadAllLines(favorites))
+        Finally
+            File.Delete(favorites)
+        End Try
+    End Sub
 End Class
