@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports Inventor.StandIn
+Imports Microsoft.Win32
 
 Public Class PublishToolTests
     ''' <summary>The stand-in application with the given sample open (none for Nothing); its main
@@ -193,6 +194,59 @@ Public Class PublishToolTests
             Assert.Equal({"Plate"}, names())
         Finally
             form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ColumnsVisibilityShowsAndHidesTheTickedColumn()
+        Dim form = OpenFromRibbon(NewApp("Frame.iam"))
+        Try
+            Application.DoEvents()
+            Dim dgv = Grid(form)
+            Dim partNumber = dgv.Columns.Cast(Of DataGridViewColumn).Single(Function(c) c.HeaderText = "Part Number")
+            Dim columns = CType(CType(Member(form, "mnuColumn"), ContextMenuStrip).Items("tsmiColumnsVisibility"), ToolStripMenuItem)
+            For Each shown In {True, False}
+                ' A right-click on the first column's header, as the grid hands it on.
+                Dim header = dgv.GetCellDisplayRectangle(0, -1, False)
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dgv, {New MouseEventArgs(MouseButtons.Right, 1, header.X + 5, header.Y + 5, 0)})
+                Dim items = columns.DropDownItems.Cast(Of ToolStripMenuItem).ToList()
+                Assert.Equal(dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.HeaderText),
+                             items.Where(Function(i) i.Checked).Select(Function(i) i.Text))
+                items.Single(Function(i) i.Text = "Part Number").PerformClick()
+                items.Single(Function(i) i.Text = "  -- Close --").PerformClick()
+                Assert.Equal(shown, partNumber.Visible)
+            Next
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChangeLanguageStoresTheChosenLanguageAndTicksItNextTime()
+        Dim before As Object
+        Using key = Registry.CurrentUser.CreateSubKey("SOFTWARE\EldeVo")
+            before = key.GetValue("Language")
+            key.DeleteValue("Language", False)
+        End Using
+        Dim form = OpenFromRibbon(NewApp("Frame.iam"))
+        Try
+            Dim help = CType(Member(form, "TSDropDownButton2"), ToolStripDropDownButton)
+            Dim languages = CType(Member(form, "tsmiChangeLanguage"), ToolStripMenuItem)
+            Dim english = Function() languages.DropDownItems.Cast(Of ToolStripMenuItem).Single(Function(i) i.Text = "English")
+            help.PerformClick()
+            Assert.False(english().Checked)
+            english().Select()
+            english().PerformClick()
+            Using key = Registry.CurrentUser.OpenSubKey("SOFTWARE\EldeVo")
+                Assert.Equal("English", key.GetValue("Language"))
+            End Using
+            help.PerformClick()
+            Assert.True(english().Checked)
+        Finally
+            form.Close()
+            Using key = Registry.CurrentUser.CreateSubKey("SOFTWARE\EldeVo")
+                If before Is Nothing Then key.DeleteValue("Language", False) Else key.SetValue("Language", before)
+            End Using
         End Try
     End Sub
 End Class
