@@ -206,8 +206,11 @@ Public Module XMLlib
         ' The upper bound 10 gives 11 slots; only 1, 4 and 5 are filled and the rest stay Nothing.
         Dim settingsArray As String() = New String(10) {}
         Dim xmlDoc As XmlDocument = LoadXMLfile(oXMLfile)
+        If xmlDoc Is Nothing Then Return settingsArray
+        Dim configNode As XmlNode = xmlDoc.SelectSingleNode("Configurations/" + oConfig)
+        If configNode Is Nothing Then Return settingsArray
 
-        For Each node As XmlNode In xmlDoc.SelectSingleNode("Configurations/" + oConfig)
+        For Each node As XmlNode In configNode
             If node.Name = "InsertFileNameonExport" Then
                 Try
                     ' A missing attribute stops the block here, so later slots stay Nothing.
@@ -280,6 +283,7 @@ Public Module XMLlib
 
     Public Function SettingsStringWithAttributes(oXMLfile As String, oConfig As String, oSetting As String, oValue As String) As String
         Dim xmlDoc As XmlDocument = LoadXMLfile(oXMLfile)
+        If xmlDoc Is Nothing Then Return Nothing
 
         Dim node As XmlNode = xmlDoc.SelectSingleNode("/Configurations/" + oConfig + "/" + oSetting)
         Dim result As String
