@@ -62,7 +62,7 @@ Public Class LabelGraphics
         surf2 = oTG.CreateSolidCylinderCone(Endpoint, AnchorPoint, 0.1, 0.1, 0.1, Type.Missing)
 
         ' DoBoolean changes surf1 in place, and only surf1 is drawn.
-        oTG.DoBoolean(surf1, surf2, Inventor.BooleanTypeEnum.kBooleanTypeDifference)
+        oTG.DoBoolean(surf1, surf2, Inventor.BooleanTypeEnum.kBooleanTypeUnion)
 
         Dim oSurfaceGraphics As SurfaceGraphics = oGraphicsNode.AddSurfaceGraphics(surf1)
 

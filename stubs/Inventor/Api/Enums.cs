@@ -25,6 +25,7 @@ namespace Inventor
     public enum BooleanTypeEnum
     {
         kBooleanTypeDifference = 1,
+        kBooleanTypeUnion = 2,
     }
 
     public enum ButtonDisplayEnum
