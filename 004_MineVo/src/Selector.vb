@@ -95,12 +95,14 @@ Public Class Selector
     End Sub
 
     Private Sub oSelectEvents_OnSelect(JustSelectedEntities As Inventor.ObjectsEnumerator, SelectionDevice As Inventor.SelectionDeviceEnum, ModelPosition As Inventor.Point, ViewPosition As Inventor.Point2d, View As Inventor.View) Handles _selectEvents.OnSelect
-        SelectedObject = JustSelectedEntities.Item(1)
+        Dim picked As Object = JustSelectedEntities.Item(1)
+        SelectedObject = Nothing
+        Me.ModelPosition = Nothing
 
-        If TypeOf SelectedObject Is Face Then
-            If TypeOf SelectedObject.Geometry Is Plane Then
+        If TypeOf picked Is Face Then
+            If TypeOf picked.Geometry Is Plane Then
 
-                Dim _selectedFace As Face = SelectedObject
+                Dim _selectedFace As Face = picked
 
 
                 SelectedObject = _selectedFace
@@ -109,8 +111,8 @@ Public Class Selector
 
             End If
         End If
-        ' Any click ends the pick. ModelPosition is set only for a planar face; otherwise it keeps
-        ' its earlier value, which is Nothing on a fresh instance.
+        ' Any click ends the pick. SelectedObject and ModelPosition are set only for a planar face;
+        ' otherwise both are Nothing.
         _stillSelecting = False
     End Sub
 End Class
