@@ -176,6 +176,7 @@ Imports InventorEldeVoCore.LanguagesLib
             If IsActive Then
                 Assembly.LoadFrom(System.IO.Path.Combine(AssemblyFolder, "Newtonsoft.Json.dll"))
             Else
+                RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf MyResolveEventHandler
                 AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf MyResolveEventHandler
             End If
             ' Load License
@@ -198,10 +199,13 @@ Imports InventorEldeVoCore.LanguagesLib
         EldeVoFlatpatternTabbtn = EldeVoPartbtn.RibbonTabs.Item("id_TabFlatPattern")
         EldeVoPlaceviewsTabbtn = EldeVoPlaceviewsbtn.RibbonTabs.Item("id_TabPlaceViews")
 
-        ' The add-in GUID doubles as the panel ClientId. The Tools and Sheet Metal panels are
-        ' always added. The other panels are looked up first and added only when Item throws, so a
-        ' ribbon reset reuses a panel already on that tab.
-        EldeVoToolspanel = EldeVoToolsTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "", False)
+        ' The add-in GUID doubles as the panel ClientId. Each panel is looked up first and added
+        ' only when Item throws, so a ribbon reset reuses a panel already on that tab.
+        Try
+            EldeVoToolspanel = EldeVoToolsTabbtn.RibbonPanels.Item("RibbonUIEldeVoPanel")
+        Catch ex As Exception
+            EldeVoToolspanel = EldeVoToolsTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "", False)
+        End Try
         Try
             EldeVoPlaceviewspanel = EldeVoPlaceviewsTabbtn.RibbonPanels.Item("RibbonUIEldeVoPanel")
         Catch ex As Exception
@@ -224,12 +228,20 @@ Imports InventorEldeVoCore.LanguagesLib
         Catch ex As Exception
             EldeVoWeldpanel = EldeVoWeldTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "id_PanelP_ShowPanels", True)
         End Try
-        EldeVoSheetmetalpanel = EldeVoSheetmetalTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "id_PanelP_ShowPanels", True)
+        Try
+            EldeVoSheetmetalpanel = EldeVoSheetmetalTabbtn.RibbonPanels.Item("RibbonUIEldeVoPanel")
+        Catch ex As Exception
+            EldeVoSheetmetalpanel = EldeVoSheetmetalTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "id_PanelP_ShowPanels", True)
+        End Try
 
         ' EldeVoPartpanel is created only under this condition. Its use further down is guarded
         ' by the same File.Exists test and must stay so, or the panel is Nothing there.
         If System.IO.File.Exists(EldeVoPropertyExist) Then
-            EldeVoPartpanel = EldeVoPartTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "id_PanelP_ShowPanels", True)
+            Try
+                EldeVoPartpanel = EldeVoPartTabbtn.RibbonPanels.Item("RibbonUIEldeVoPanel")
+            Catch ex As Exception
+                EldeVoPartpanel = EldeVoPartTabbtn.RibbonPanels.Add("EldeVo", "RibbonUIEldeVoPanel", "{ae875956-8e11-47b0-afbe-7b3a28017b28}", "id_PanelP_ShowPanels", True)
+            End Try
         End If
 
         ' Add toolbar buttons to the panel.
