@@ -47,13 +47,13 @@ Public Class GridRowComparer
 
         If leftValue Is Nothing OrElse leftValue = String.Empty Then
             If rightValue IsNot Nothing AndAlso rightValue <> String.Empty Then
-                Return -1 * ascendingFlag
+                Return 1
             End If
         End If
 
         If leftValue IsNot Nothing AndAlso leftValue <> String.Empty Then
             If rightValue Is Nothing OrElse rightValue = String.Empty Then
-                Return 1 * ascendingFlag
+                Return -1
             End If
         End If
 
