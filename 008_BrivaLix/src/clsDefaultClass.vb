@@ -74,6 +74,7 @@ Public Class clsDefaultClass
         frmSheetMetal.startPTsettings()
 
         frmSheetMetal.ShowDialog()
+        frmSheetMetal.Dispose()
 
     End Sub
 
