@@ -38,13 +38,13 @@ Public Class frmAssociatedDrawingFiles
 
         Dim strDrawingFiles As String()
         If DrawingsList.StartsWith("*") = True Then DrawingsList = DrawingsList.Substring(1)
-        ' An empty string or a trailing ';' yields an item with an empty name.
-        strDrawingFiles = DrawingsList.Split(New [Char]() {";"c})
+        ' Empty entries, such as from an empty string or a trailing ';', are skipped.
+        strDrawingFiles = DrawingsList.Split(New [Char]() {";"c}, StringSplitOptions.RemoveEmptyEntries)
         For i As Integer = 0 To strDrawingFiles.Count - 1
             Dim addItem As ListViewItem = lvwDrawings.Items.Add(Path.GetFileName(strDrawingFiles(i)))
-            ' The comparison is case-sensitive. Any other extension, including ".DWG", gets index
+            ' The comparison ignores case. Any other extension gets index
             ' 1.
-            If Path.GetExtension(strDrawingFiles(i)) = ".dwg" Then
+            If String.Equals(Path.GetExtension(strDrawingFiles(i)), ".dwg", StringComparison.OrdinalIgnoreCase) Then
                 addItem.ImageIndex = 0
             Else
                 addItem.ImageIndex = 1
@@ -56,7 +56,7 @@ Public Class frmAssociatedDrawingFiles
     End Sub
 
     Private Sub lvwDrawings_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lvwDrawings.SelectedIndexChanged
-        btnOkFilter.Enabled = True
+        btnOkFilter.Enabled = lvwDrawings.SelectedItems.Count > 0
         ' SelectedFile is rebuilt from the Location column and the file name, and is Nothing when
         ' the selection is cleared.
         If lvwDrawings.SelectedItems.Count > 0 Then
