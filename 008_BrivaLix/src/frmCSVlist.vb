@@ -38,6 +38,7 @@ Public Class frmCSVlist
     Public Sub readData()
 
         ListBox1.Items.Clear()
+        btnOkcsv.Enabled = True
 
         If GridType = 0 Then
 
@@ -78,7 +79,10 @@ Public Class frmCSVlist
             Loop
 
             objReader.Close()
-        Catch
+        Catch ex As Exception
+            ListBox1.Items.Clear()
+            btnOkcsv.Enabled = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
