@@ -112,43 +112,43 @@ Public Class frmColor
                 _red = 0
                 _green = 0
                 _blue = 0
-                strHex = "000"
+                strHex = "000000"
                 Exit Sub
             Case 1
                 _red = 255
                 _green = 0
                 _blue = 0
-                strHex = "FF00"
+                strHex = "FF0000"
                 Exit Sub
             Case 2
                 _red = 255
                 _green = 255
                 _blue = 0
-                strHex = "FFFF0"
+                strHex = "FFFF00"
                 Exit Sub
             Case 3
                 _red = 0
                 _green = 255
                 _blue = 0
-                strHex = "0FF0"
+                strHex = "00FF00"
                 Exit Sub
             Case 4
                 _red = 0
                 _green = 255
                 _blue = 255
-                strHex = "0FFFF"
+                strHex = "00FFFF"
                 Exit Sub
             Case 5
                 _red = 0
                 _green = 0
                 _blue = 255
-                strHex = "00FF"
+                strHex = "0000FF"
                 Exit Sub
             Case 6
                 _red = 255
                 _green = 0
                 _blue = 255
-                strHex = "FF0FF"
+                strHex = "FF00FF"
                 Exit Sub
             Case 7
                 _red = 255
@@ -172,19 +172,19 @@ Public Class frmColor
                 _red = 255
                 _green = 0
                 _blue = 0
-                strHex = "FF00"
+                strHex = "FF0000"
                 Exit Sub
             Case 11
                 _red = 255
                 _green = 170
-                _blue = 179
+                _blue = 170
                 strHex = "FFAAAA"
                 Exit Sub
             Case 12
                 _red = 189
                 _green = 0
                 _blue = 0
-                strHex = "BD00"
+                strHex = "BD0000"
                 Exit Sub
             Case 13
                 _red = 189
@@ -196,7 +196,7 @@ Public Class frmColor
                 _red = 129
                 _green = 0
                 _blue = 0
-                strHex = "8100"
+                strHex = "810000"
                 Exit Sub
             Case 15
                 _red = 129
@@ -208,7 +208,7 @@ Public Class frmColor
                 _red = 104
                 _green = 0
                 _blue = 0
-                strHex = "6800"
+                strHex = "680000"
                 Exit Sub
             Case 17
                 _red = 104
@@ -220,7 +220,7 @@ Public Class frmColor
                 _red = 79
                 _green = 0
                 _blue = 0
-                strHex = "4F00"
+                strHex = "4F0000"
                 Exit Sub
             Case 19
                 _red = 79
@@ -232,13 +232,13 @@ Public Class frmColor
                 _red = 255
                 _green = 63
                 _blue = 0
-                strHex = "FF3F0"
+                strHex = "FF3F00"
                 Exit Sub
             Case 30
                 _red = 255
                 _green = 127
                 _blue = 0
-                strHex = "FF7F0"
+                strHex = "FF7F00"
                 Exit Sub
             Case 40
                 _red = 255
@@ -250,13 +250,13 @@ Public Class frmColor
                 _red = 255
                 _green = 255
                 _blue = 0
-                strHex = "FFFF0"
+                strHex = "FFFF00"
                 Exit Sub
             Case 60
                 _red = 191
                 _green = 255
                 _blue = 0
-                strHex = "BFFF0"
+                strHex = "BFFF00"
                 Exit Sub
             Case 70
                 _red = 127
