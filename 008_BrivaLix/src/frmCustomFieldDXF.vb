@@ -21,8 +21,8 @@ Public Class frmCustomFieldDXF
     End Sub
 
     Sub SetButtons()
-        ' Nothing disables it again.
-        Me.btnOk.Enabled = True
+        ' Disabled again while the box is empty.
+        Me.btnOk.Enabled = Not String.IsNullOrEmpty(Me.txtCustomProp.Text)
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
