@@ -101,8 +101,8 @@ Public Class frmFilter
   End Sub
 
   ''' <summary>
-  ''' Empty boxes are skipped in each list on its own, so properties and values can pair up
-  ''' differently than on screen.
+  ''' Rows with an empty property box are skipped in both lists, so properties and values pair up
+  ''' as on screen.
   ''' </summary>
   Private Sub btnOkFilter_Click(sender As Object, e As EventArgs) Handles btnOkFilter.Click
     Dim pO As New List(Of String)
@@ -115,11 +115,11 @@ Public Class frmFilter
     txtVals1.Text = String.Join(";", pO)
 
     Dim pO2 As New List(Of String)
-    If txtFilter1a.Text <> "" Then pO2.Add(txtFilter1a.Text)
-    If txtFilter2a.Text <> "" Then pO2.Add(txtFilter2a.Text)
-    If txtFilter3a.Text <> "" Then pO2.Add(txtFilter3a.Text)
-    If txtFilter4a.Text <> "" Then pO2.Add(txtFilter4a.Text)
-    If txtFilter5a.Text <> "" Then pO2.Add(txtFilter5a.Text)
+    If txtFilter1.Text <> "" Then pO2.Add(txtFilter1a.Text)
+    If txtFilter2.Text <> "" Then pO2.Add(txtFilter2a.Text)
+    If txtFilter3.Text <> "" Then pO2.Add(txtFilter3a.Text)
+    If txtFilter4.Text <> "" Then pO2.Add(txtFilter4a.Text)
+    If txtFilter5.Text <> "" Then pO2.Add(txtFilter5a.Text)
 
     txtVals2.Text = String.Join(";", pO2)
 
