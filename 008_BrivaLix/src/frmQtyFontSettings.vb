@@ -77,7 +77,7 @@ Public Class frmQtyFontSettings
 
         ' Index 7 is the starting colour when the cell is empty.
         CI.transColor = 7
-        If Not dgvPdfInfo.Rows(e.RowIndex).Cells(3).Value = Nothing Then
+        If dgvPdfInfo.Rows(e.RowIndex).Cells(3).Value IsNot Nothing AndAlso dgvPdfInfo.Rows(e.RowIndex).Cells(3).Value.ToString() <> "" Then
           CI.transColor = CInt(dgvPdfInfo.Rows(e.RowIndex).Cells(3).Value)
         End If
         CI.loadColors()  'fillbox is already transcolor
@@ -139,7 +139,8 @@ Public Class frmQtyFontSettings
       ds.Tables.Add(dt)
 
     Catch ex As Exception
-
+      MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+      Me.DialogResult = DialogResult.None
     End Try
   End Sub
 
