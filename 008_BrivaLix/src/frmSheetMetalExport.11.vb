@@ -338,7 +338,7 @@ Partial Public Class frmSheetMetalExport
                 ' for as long as the loaded image is alive.
                 Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
                 OleSavePictureFile(ipdThumb, CatchFile)
-                picPreview.Image = Image.FromFile(CatchFile, True)
+                picPreview.Image = LoadThumbnailImage(CatchFile)
 
                 Dim strDesc As String = oDocThumb.PropertySets("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").ItemByPropId(29).Value
                 If strDesc = Nothing Then
@@ -383,7 +383,7 @@ Partial Public Class frmSheetMetalExport
                 Dim ipdThumb As stdole.IPictureDisp = oDocThumb.Thumbnail
                 Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
                 OleSavePictureFile(ipdThumb, CatchFile)
-                picPreview.Image = Image.FromFile(CatchFile, True)
+                picPreview.Image = LoadThumbnailImage(CatchFile)
                 lblDescription.Text = String.Empty
 
                 If blnAlreadyOpen = False Then
@@ -406,7 +406,7 @@ Partial Public Class frmSheetMetalExport
                         Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
 
                         OleSavePictureFile(ipdThumb, CatchFile)
-                        picPreview.Image = Image.FromFile(CatchFile, True)
+                        picPreview.Image = LoadThumbnailImage(CatchFile)
                         Dim strDesc As String = oDocThumb.PropertySets("{32853F0F-3444-11D1-9E93-0060B03C1CA6}").ItemByPropId(29).Value
 
                         Dim oMassProps As Inventor.MassProperties = oDocThumb.ComponentDefinition.MassProperties
@@ -480,6 +480,12 @@ Partial Public Class frmSheetMetalExport
 
     End Sub
 
+    Private Function LoadThumbnailImage(ByVal fileName As String) As Image
+        Using img As Image = Image.FromFile(fileName, True)
+            Return New Bitmap(img)
+        End Using
+    End Function
+
     Sub ChangeThumbnails(ByVal oDispMode As Integer)
         Dim oldActiveColorSchemeName As String = IV.ActiveColorScheme.Name
         Dim oldBackgroundEnum As BackgroundTypeEnum = IV.ColorSchemes.BackgroundType
@@ -530,15 +536,7 @@ Partial Public Class frmSheetMetalExport
                             iCount += 1
                         Catch ex As Exception
                             oDoc.Close(False)
-                            IV.GeneralOptions.Show3DIndicator = oldShowIndicatorState
-                            IV.ColorSchemes.Item(oldActiveColorSchemeName).Activate()
-                            IV.ColorSchemes.BackgroundType = oldBackgroundEnum
-                            IV.DisplayOptions.NewWindowDisplayMode = oldDisplayModeEnum
-                            IV.SilentOperation = bSilentOperation
                         End Try
-
-
-                        If IV.ActiveEditDocument.FullFileName <> strFoundFile Then oDoc.Close(False)
                     End If
                 Next
             End If
@@ -562,11 +560,12 @@ Partial Public Class frmSheetMetalExport
         Try
             ' Writes a JPEG beside the source with the same base name and the extension "Jpeg",
             ' for example C:\a\b.bmp becomes C:\a\b.Jpeg; any failure returns False.
-            Dim myImage As New Bitmap(BMPFullPath)
-            Dim CreateFile As String = System.IO.Path.GetDirectoryName(BMPFullPath) & "\"
-            CreateFile += System.IO.Path.GetFileNameWithoutExtension(BMPFullPath)
-            CreateFile = CreateFile & "." & MYFILETYPE.ToString()
-            myImage.Save(CreateFile, MYFILETYPE)
+            Using myImage As New Bitmap(BMPFullPath)
+                Dim CreateFile As String = System.IO.Path.GetDirectoryName(BMPFullPath) & "\"
+                CreateFile += System.IO.Path.GetFileNameWithoutExtension(BMPFullPath)
+                CreateFile = CreateFile & "." & MYFILETYPE.ToString()
+                myImage.Save(CreateFile, MYFILETYPE)
+            End Using
             Return True
         Catch
             Return False
