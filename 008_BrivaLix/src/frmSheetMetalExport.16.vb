@@ -98,11 +98,11 @@ Partial Public Class frmSheetMetalExport
         strReturn = findIllegalChars(strReturn)
 
         If Not (strMid Is Nothing) Then
-            ' The length is taken once, before any trimming. Example: "-A-B" with separator "-"
+            ' The length is taken again before each trim. Example: "-A-B" with separator "-"
             ' gives 4 - 1 = 3, and Right keeps "A-B".
             Dim intMidLength As Long = Len(strReturn) - strMid.Length
             If strReturn.StartsWith(strMid) Then strReturn = Microsoft.VisualBasic.Right(strReturn, intMidLength)
-            If strReturn.EndsWith(strMid) Then strReturn = Microsoft.VisualBasic.Left(strReturn, intMidLength)
+            If strReturn.EndsWith(strMid) Then strReturn = Microsoft.VisualBasic.Left(strReturn, Len(strReturn) - strMid.Length)
         End If
 
         Return strReturn
@@ -338,6 +338,7 @@ Partial Public Class frmSheetMetalExport
         End If
         If Not partFlag Then
             Dim drawingname As String = Me.DataGridView1.Item(_columnDwg, DataGridView1.CurrentCell.RowIndex).Tag
+            If drawingname = Nothing Then Exit Sub
             ' A ";" in the tag means several drawings are linked, so the user picks one from a
             ' list.
             If drawingname.Contains(";") Then
@@ -524,6 +525,7 @@ Partial Public Class frmSheetMetalExport
             _columnDoc = 9
         End If
         Dim drawingname As String = Me.DataGridView1.Item(_columnDwg, Me.DataGridView1.CurrentCell.RowIndex).Tag
+        If drawingname = Nothing Then Exit Sub
         If drawingname.StartsWith("#") Or drawingname.StartsWith("!") Then
             Dim strText As String = " is missing from your workspace." & vbCrLf &
                 "Would you like to download it from the Vault?"
