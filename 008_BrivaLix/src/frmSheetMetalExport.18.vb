@@ -9,8 +9,11 @@ Partial Public Class frmSheetMetalExport
     ''' </summary>
     Sub FillBendTables()
         Dim cMenu As New ContextMenuStrip
+        cMenu.Name = "bendTablesMenu"
         cMenu.RenderMode = ToolStripRenderMode.System
+        Dim oldMenu As ContextMenuStrip = DataGridView1.ContextMenuStrip
         DataGridView1.ContextMenuStrip = cMenu
+        If oldMenu IsNot Nothing AndAlso oldMenu.Name = cMenu.Name Then oldMenu.Dispose()
 
         cMenu.Items.Clear()
         oDesignProjectMgr = IV.DesignProjectManager
@@ -64,7 +67,7 @@ Partial Public Class frmSheetMetalExport
                 Dim cm3 As ToolStripMenuItem = New ToolStripMenuItem(s, Nothing, New EventHandler(AddressOf cMenu3_Click))
                 cMenu.Items.Add(cm3)
             Next
-        ElseIf DataGridView1.SelectedCells.Count <= 1 Then
+        ElseIf DataGridView1.SelectedCells.Count <= 1 AndAlso DataGridView1.CurrentCell IsNot Nothing Then
             Dim u As Inventor.SheetMetalComponentDefinition = Nothing
             For Each p In AllPartsList
                 ' Rows are matched to parts by file name without extension in column 0; the first
@@ -75,12 +78,14 @@ Partial Public Class frmSheetMetalExport
                 End If
             Next
             Dim cLinUnfoldM As Inventor.UnfoldMethod = Nothing
-            For Each cLinUnfoldM In u.UnfoldMethods
-                If (cLinUnfoldM.StyleLocation = Inventor.StyleLocationEnum.kLocalStyleLocation Or cLinUnfoldM.StyleLocation = Inventor.StyleLocationEnum.kBothStyleLocation) AndAlso (cLinUnfoldM.UnfoldMethodType = Inventor.UnfoldMethodTypeEnum.kLinearUnfoldMethod) Then
-                    Dim cm2 As ToolStripMenuItem = New ToolStripMenuItem(cLinUnfoldM.Name & " | [" & cLinUnfoldM.kFactor.ToString() & "]", Nothing, New EventHandler(AddressOf cMenu2_Click))
-                    cMenu.Items.Add(cm2)
-                End If
-            Next
+            If u IsNot Nothing Then
+                For Each cLinUnfoldM In u.UnfoldMethods
+                    If (cLinUnfoldM.StyleLocation = Inventor.StyleLocationEnum.kLocalStyleLocation Or cLinUnfoldM.StyleLocation = Inventor.StyleLocationEnum.kBothStyleLocation) AndAlso (cLinUnfoldM.UnfoldMethodType = Inventor.UnfoldMethodTypeEnum.kLinearUnfoldMethod) Then
+                        Dim cm2 As ToolStripMenuItem = New ToolStripMenuItem(cLinUnfoldM.Name & " | [" & cLinUnfoldM.kFactor.ToString() & "]", Nothing, New EventHandler(AddressOf cMenu2_Click))
+                        cMenu.Items.Add(cm2)
+                    End If
+                Next
+            End If
         End If
         cMenu.Items.Add(New ToolStripSeparator())
         Dim smi As ToolStripMenuItem = New ToolStripMenuItem("Settings", Nothing, New EventHandler(AddressOf FileMenuItemClick))
@@ -190,6 +195,7 @@ Partial Public Class frmSheetMetalExport
         Dim oSheetMetalCompDef As Inventor.SheetMetalComponentDefinition
         oSheetMetalCompDef = CType(oDoc, Inventor.PartDocument).ComponentDefinition
         Dim [dim] As String()
+        Dim bApplied As Boolean = False
         Try
             DeleteUnfoldMethods(oSheetMetalCompDef)
 
@@ -201,6 +207,7 @@ Partial Public Class frmSheetMetalExport
                 Dim CurrentlinearUnfolder As Inventor.UnfoldMethod = oSheetMetalCompDef.UnfoldMethods.AddLinearUnfoldMethod(strLName, strLValue)
                 oSheetMetalCompDef.UnfoldMethod = CurrentlinearUnfolder
             End If
+            bApplied = True
         Catch ex As Exception
             MessageBox.Show("Copy k-factor to " & System.IO.Path.GetFileName(strBest) & " failed!", strAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
@@ -210,7 +217,7 @@ Partial Public Class frmSheetMetalExport
         [dim] = UpdateDimensions(strBest)
         ' Column 7 holds the flat size, column 8 the unfold method or K-factor.
         DataGridView1.Item(7, cCurrentCell).Value = [dim](0)
-        DataGridView1.Item(8, cCurrentCell).Value = strLValue
+        If bApplied Then DataGridView1.Item(8, cCurrentCell).Value = strLValue
         Return Nothing
     End Function
     ''' <summary>
@@ -315,6 +322,10 @@ Partial Public Class frmSheetMetalExport
                 dblThickVal = dblThickVal * Factor
                 strThickness = dblThickVal.ToString("F3")
                 strThickness = strThickness & " " & Units
+            Else
+                Factor = oDocDimCell.UnitsOfMeasure.ConvertUnits(1, Inventor.UnitsTypeEnum.kCentimeterLengthUnits, oDocDimCell.UnitsOfMeasure.LengthUnits)
+                dblThickVal = dblThickVal * Factor
+                strThickness = RoundThickness(dblThickVal) & " " & Units
             End If
         Catch ex As Exception
             strThickness = "ERROR"

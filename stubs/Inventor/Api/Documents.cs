@@ -69,6 +69,7 @@ namespace Inventor
     public interface UnitsOfMeasure
     {
         UnitsTypeEnum AngleUnits { get; }
+        double ConvertUnits(double Value, UnitsTypeEnum InputUnits, UnitsTypeEnum OutputUnits);
         int LengthDisplayPrecision { get; set; }
         UnitsTypeEnum LengthUnits { get; set; }
     }

@@ -264,6 +264,7 @@ namespace Inventor
         kInchLengthUnits = 1,
         kMillimeterLengthUnits = 2,
         kRadianAngleUnits = 3,
+        kCentimeterLengthUnits = 4,
     }
 
     public enum ValueTypeEnum

@@ -343,6 +343,8 @@ namespace Inventor.StandIn
         public int LengthDisplayPrecision { get; set; } = 3;
         /// <summary>The length unit as the XML writes it ("mm", "in").</summary>
         public string LengthUnitName => Units.NameOf(_length);
+        public double ConvertUnits(double Value, UnitsTypeEnum InputUnits, UnitsTypeEnum OutputUnits) =>
+            Value * Units.Factor(Units.NameOf(InputUnits)) / Units.Factor(Units.NameOf(OutputUnits));
     }
 
     // ------------------------------------------------------------------ property sets
@@ -510,7 +512,7 @@ namespace Inventor.StandIn
             }
         }
 
-        public static string NameOf(UnitsTypeEnum u) => u == UnitsTypeEnum.kInchLengthUnits ? "in" : "mm";
+        public static string NameOf(UnitsTypeEnum u) => u == UnitsTypeEnum.kInchLengthUnits ? "in" : u == UnitsTypeEnum.kCentimeterLengthUnits ? "cm" : "mm";
         public static UnitsTypeEnum Parse(string name) => name == "in" ? UnitsTypeEnum.kInchLengthUnits : UnitsTypeEnum.kMillimeterLengthUnits;
 
         public static double ParseNumber(string text)
