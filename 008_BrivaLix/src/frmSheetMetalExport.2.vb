@@ -138,9 +138,11 @@ Partial Public Class frmSheetMetalExport
                                 tsmiDeleteDrawing.Enabled = False
                                 tsmiCreateDrawing.Enabled = True
                             Else
-                                ' A Tag containing ";" here enables Open only.
+                                ' A Tag containing ";" here enables Print and Open and disables Create.
                                 If DataGridView1.Item(8, DataGridView1.CurrentCell.RowIndex).Tag.ToString().Contains(";") Then
+                                    tsmiPrintDrawing.Enabled = True
                                     tsmiOpenDrawing.Enabled = True
+                                    tsmiCreateDrawing.Enabled = False
                                 Else
                                     tsmiPrintDrawing.Enabled = True
                                     tsmiOpenDrawing.Enabled = True
@@ -176,11 +178,16 @@ Partial Public Class frmSheetMetalExport
                     ' A new strip is built on every right-click in this layout and shown straight
                     ' away at the mouse position.
                     Dim bomContext As New ContextMenuStrip
+                    bomContext.Name = "bomContext"
                     Dim tsmiOpenDrawing As New ToolStripMenuItem("Open Drawing")
                     RemoveHandler tsmiOpenDrawing.Click, AddressOf ToonKolom4Waarde
                     AddHandler tsmiOpenDrawing.Click, AddressOf ToonKolom4Waarde
                     bomContext.Items.Add(tsmiOpenDrawing)
+                    Dim oldContext As ContextMenuStrip = DataGridView1.ContextMenuStrip
                     DataGridView1.ContextMenuStrip = bomContext
+                    If oldContext IsNot Nothing AndAlso oldContext.Name = "bomContext" Then
+                        oldContext.Dispose()
+                    End If
                     DataGridView1.ContextMenuStrip.Show(DataGridView1, New Point(e.X, e.Y))
                 Else
                     DataGridView1.ContextMenuStrip = Nothing
