@@ -37,6 +37,7 @@ Partial Public Class frmSheetMetalExport
             oWorkSheet1 = Nothing
             oExcel.Workbooks.Close()
             oWorkBook = Nothing
+            oExcel.Quit()
             Exit Sub
         End Try
         If Not oExcel Is Nothing Then
