@@ -52,6 +52,8 @@ Partial Public Class frmSheetMetalExport
                 objSheets = Nothing
                 oExcel.Workbooks.Close()
                 objBook = Nothing
+                oExcel.Quit()
+                Exit Sub
             End Try
 
             'true:  -> show opening of Sheetmetal file in 
