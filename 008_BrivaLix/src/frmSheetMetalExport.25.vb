@@ -27,18 +27,26 @@ Partial Public Class frmSheetMetalExport
         If CheckIfFolderExist(System.IO.Path.GetDirectoryName((strPartList))) = True Then
             xlAppTemplate = CreateObject("Excel.Application")
 
-            ' Saving the opened template under the new name leaves the template file unchanged,
-            ' and all writes go to the copy.
-            xlAppNewBook = xlAppTemplate.Workbooks.Open(strTemplatePL)
-            xlAppNewBook.SaveAs(strPartList)
+            Try
+                ' Saving the opened template under the new name leaves the template file unchanged,
+                ' and all writes go to the copy.
+                xlAppNewBook = xlAppTemplate.Workbooks.Open(strTemplatePL)
+                xlAppNewBook.SaveAs(strPartList)
 
-            ' Closes every workbook in this Excel instance. The instance was created just above,
-            ' so only the copy is open.
-            xlAppTemplate.Workbooks.Close()
+                ' Closes every workbook in this Excel instance. The instance was created just above,
+                ' so only the copy is open.
+                xlAppTemplate.Workbooks.Close()
 
-            xlAppNewBook = Nothing
+                xlAppNewBook = Nothing
 
-            xlAppNewBook = xlAppTemplate.Workbooks.Open(strPartList)
+                xlAppNewBook = xlAppTemplate.Workbooks.Open(strPartList)
+            Catch ex As Exception
+                xlAppNewBook = Nothing
+                xlAppTemplate.Quit()
+                If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
+                xlAppTemplate = Nothing
+                Throw
+            End Try
 
             oSheetMechanisch = Nothing
             oSheetArtikelenImport = Nothing
@@ -54,6 +62,10 @@ Partial Public Class frmSheetMetalExport
                 oSheetMechanisch = Nothing
                 xlAppTemplate.Workbooks.Close()
                 xlAppNewBook = Nothing
+                xlAppTemplate.Quit()
+                If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
+                xlAppTemplate = Nothing
+                Throw
             End Try
 
             Try
@@ -66,6 +78,10 @@ Partial Public Class frmSheetMetalExport
                 oSheetArtikelenImport = Nothing
                 xlAppTemplate.Workbooks.Close()
                 xlAppNewBook = Nothing
+                xlAppTemplate.Quit()
+                If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
+                xlAppTemplate = Nothing
+                Throw
             End Try
 
             If Not xlAppTemplate Is Nothing Then
