@@ -113,6 +113,9 @@ Partial Public Class frmSheetMetalExport
             Try
                 loadVaultData(True)
             Catch ex As Exception
+                MessageBox.Show(ex.Message, strAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                btnReadVault.Image = myIcons.GetIcon("NoVault")
+                btnReadVault.Checked = False
             End Try
             AddHandler DataGridView1.CellValueChanged, AddressOf HandlersAction
 
@@ -225,7 +228,7 @@ Partial Public Class frmSheetMetalExport
         doc2 = IV.Documents.Open(strFile, False)
 
         Dim oFace As Inventor.Face
-        oFace = oSheetMetalCompDef.SurfaceBodies.Item(1)
+        oFace = oSheetMetalCompDef.FlatPattern.TopFace
         doc2.SelectSet.Select(oFace)
 
         ' Export sheet metal flat pattern to DXF
@@ -643,7 +646,7 @@ Partial Public Class frmSheetMetalExport
         ' The source part is hidden in the top assembly and set to phantom so the split parts
         ' replace it.
         For Each oiAod In oDoc.ComponentDefinition.Occurrences
-            If oiAod.Definition.Document.FullDocumentName Like oDocDerived.FullFileName Then
+            If oiAod.Definition.Document.FullDocumentName = oDocDerived.FullFileName Then
                 oiAod.Visible = False
                 Exit For
             End If
