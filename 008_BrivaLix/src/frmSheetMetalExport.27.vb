@@ -287,10 +287,10 @@ Partial Public Class frmSheetMetalExport
             oDataMedium1.FileName = System.IO.Path.GetDirectoryName(strFileName) & "\" & System.IO.Path.GetFileNameWithoutExtension(strFileName) & ".stp"
 
             ' Export the file
-            STEPAddIn.SaveCopyAs(IV.ActiveDocument, oTranslationContext, oOptions1, oDataMedium1)
+            STEPAddIn.SaveCopyAs(oPartDoc, oTranslationContext, oOptions1, oDataMedium1)
 
             '' Close the translated document and don't save changes.
-            IV.ActiveDocument.Close(True)
+            oPartDoc.Close(True)
 
         End If
 
@@ -410,6 +410,10 @@ Partial Public Class frmSheetMetalExport
         If showstate Then
             formPreviewThumb.ParentEventClosing()
         Else
+            If formPreviewThumb IsNot Nothing Then
+                RemoveHandler EventFired, AddressOf formPreviewThumb.ParentEventFired
+                formPreviewThumb.Dispose()
+            End If
             formPreviewThumb = New frmThumbnailPreview()
 
             formPreviewThumb.Left = Me.Right - 12
@@ -509,8 +513,10 @@ Partial Public Class frmSheetMetalExport
             ' The file name is appended to Value as is, so Value must end in a backslash.
             ShareFilePath += Path.GetFileName(destinationFilePath)
 
-            oUser = objNodeXmlOutput.Attributes.GetNamedItem("User").Value
-            oPwd = objNodeXmlOutput.Attributes.GetNamedItem("Password").Value
+            Dim oUserAttr As XmlNode = objNodeXmlOutput.Attributes.GetNamedItem("User")
+            Dim oPwdAttr As XmlNode = objNodeXmlOutput.Attributes.GetNamedItem("Password")
+            If oUserAttr IsNot Nothing Then oUser = oUserAttr.Value
+            If oPwdAttr IsNot Nothing Then oPwd = oPwdAttr.Value
         Else
             MessageBox.Show("XML-share cannot be found.", strAppName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
@@ -535,7 +541,7 @@ Partial Public Class frmSheetMetalExport
         Catch ex As Exception
         End Try
         'Release 9 May 2022
-        materialName = materialName.PadRight(7, "0")
+        materialName = If(materialName, String.Empty).PadRight(7, "0")
 
         'Release 18 may 2022
         xmlDoc = New XmlDocument()
@@ -641,11 +647,16 @@ Partial Public Class frmSheetMetalExport
         processInfo.WorkingDirectory = Path.GetPathRoot(Path.GetTempPath())
 
         Dim p As Process = Process.Start(processInfo)
-        p.WaitForExit(timeout)
-
         Dim ExitCode As Integer
-        ExitCode = p.ExitCode
-        p.Close()
+        Try
+            If Not p.WaitForExit(timeout) Then
+                p.Kill()
+                p.WaitForExit()
+            End If
+            ExitCode = p.ExitCode
+        Finally
+            p.Close()
+        End Try
 
         Return ExitCode
     End Function

@@ -127,6 +127,20 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub WithoutShareCredentialsTheBomXmlStaysInTheTempFolder()
+        Dim layersFile = Path.Combine(_work, "Design Data", "Eldevo", "DXFlayers.xml")
+        Dim layers = XDocument.Load(layersFile)
+        Dim share = layers.Root.Element("Default").Elements("Setting").Single(Function(s) s.@ID = "XMLoutput")
+        share.Attribute("User").Remove()
+        share.Attribute("Password").Remove()
+        layers.Save(layersFile)
+        Dim before = Directory.GetFiles(Path.GetTempPath(), "Frame*.xml")
+        Export(Open("Frame.iam"), 2, "rbnExportBOM_XML", "Bracket")
+        IO.File.Delete(Directory.GetFiles(Path.GetTempPath(), "Frame*.xml").Except(before).Single())
+        Assert.False(Directory.Exists(Path.Combine(_work, "share")))
+    End Sub
+
+    <Fact>
     Public Sub TickedSheetMetalPartsExportToStepIgesAndFlatStepNamingThePart()
         Dim form = Open("Frame.iam")
         Export(form, 0, "rbnExportOptionsSTEP", "Bracket")
