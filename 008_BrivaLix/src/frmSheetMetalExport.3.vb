@@ -224,6 +224,7 @@ Partial Public Class frmSheetMetalExport
         If result = DialogResult.OK Then
             mySettings.CheckFlatPattern = newSettingCheckFlat.oCheck
         End If
+        newSettingCheckFlat.Dispose()
     End Sub
     Private Sub FlatPatternOrientationClick(sender As Object, e As EventArgs)
         Dim oSMdoc As PartDocument, oSheet As SheetMetalComponentDefinition = Nothing
