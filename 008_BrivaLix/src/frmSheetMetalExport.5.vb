@@ -271,12 +271,13 @@ Partial Public Class frmSheetMetalExport
             'create a new instance
             Dim xmlDoc As New XmlDocument()
             Dim Reader As New FileStream(saveDirectory & FileName & ".xml", FileMode.Open, IO.FileAccess.Read)
-            'load the contents of the file into the xml document
-            xmlDoc.Load(Reader)
-            'read by tag name
-            Dim dgvNodes As XmlNodeList = xmlDoc.GetElementsByTagName("column")
 
             Try
+                'load the contents of the file into the xml document
+                xmlDoc.Load(Reader)
+                'read by tag name
+                Dim dgvNodes As XmlNodeList = xmlDoc.GetElementsByTagName("column")
+
                 ' A bad value or a saved index past the current column count throws and stops the
                 ' loop. For example, index 25 fails when no custom column was added. Columns
                 ' applied before the failure keep their saved layout.
