@@ -433,6 +433,8 @@ Partial Public Class frmSheetMetalExport
             Return oOccsStructured
         End Try
 
+        If oParent Is Nothing Then Return oOccsStructured
+
         If oParent.BOMStructure = oBomStruc Then
             oOccsStructured = oOccsStructured + 1
         Else
@@ -545,6 +547,8 @@ Partial Public Class frmSheetMetalExport
         ' Picking a disabled view enables it on the document before it is read. The suffix is
         ' dropped so the name matches the BOM view.
         Select Case strBom
+            Case "Structured (First Level Only)"
+                strBom = "Structured"
             Case "Structured (Disabled)"
                 oDocBOM.StructuredViewEnabled = True
                 strBom = "Structured"
