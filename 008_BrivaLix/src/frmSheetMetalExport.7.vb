@@ -193,6 +193,7 @@ Partial Public Class frmSheetMetalExport
 									Try
 										oiProperty = oPartDoc.PropertySets.Item("{D5CDD505-2E9C-101B-9397-08002B2CF9AE}")(col1.Value).Value
 									Catch ex As Exception
+										oiProperty = Nothing
 									End Try
 
 									Dim oArray1 As String() = oPath7.Attributes("Value").Value.Split(";")
@@ -960,7 +961,12 @@ Partial Public Class frmSheetMetalExport
 		Next row1
 		intProgress4 += 1
 
-		If IV.ActiveEditDocument.DocumentType = DocumentTypeEnum.kAssemblyDocumentObject Then oPartDoc.Close()
+		If oPartDoc IsNot Nothing AndAlso IV.ActiveEditDocument.DocumentType = DocumentTypeEnum.kAssemblyDocumentObject Then
+			Try
+				oPartDoc.Close()
+			Catch
+			End Try
+		End If
 		' Restores the configuration that was selected before the export.
 		If tsCB1.Tag <> "" Then
 			Try
