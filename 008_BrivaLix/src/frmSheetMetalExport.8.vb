@@ -12,10 +12,10 @@ Partial Public Class frmSheetMetalExport
         Dim assetToCopy As Inventor.Asset = IV.AssetLibraries("AFEFC330-5E61-4E24-814F-AE810148B79D").AppearanceAssets(assetName)
         Dim assetAlreadyExists As Boolean = False
 
-        ' Copy only when no appearance in the part has the same display name, so repeated calls
+        ' Copy only when no appearance in the part has the same internal name, so repeated calls
         ' add no duplicates.
         For Each docAsset As Inventor.Asset In oPartDoc.AppearanceAssets
-            If docAsset.DisplayName = assetName Then
+            If docAsset.Name = assetToCopy.Name Then
                 assetAlreadyExists = True
                 Exit For
             End If
@@ -219,6 +219,8 @@ Partial Public Class frmSheetMetalExport
 
 NextFeature:
         Next feature
+
+        Return True
 
     End Function
 

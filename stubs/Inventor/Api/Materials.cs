@@ -7,6 +7,7 @@ namespace Inventor
     {
         Asset CopyTo(PartDocument Target);
         string DisplayName { get; }
+        string Name { get; }
     }
 
     public interface Assets
