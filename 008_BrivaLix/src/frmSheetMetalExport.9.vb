@@ -189,7 +189,7 @@ Partial Public Class frmSheetMetalExport
                     g_L = "-"
                 End Try
 
-                ' This keeps the default angle strings, not the part's values, as the fallback
+                ' This keeps the part's angle strings, as read below, as the fallback
                 ' when parsing below throws.
                 Dim cuttingAngleLeftModFromPart As String = cuttingAngleLeftMod
                 Dim cuttingAngleRightModFromPart As String = cuttingAngleRightMod
@@ -206,6 +206,8 @@ Partial Public Class frmSheetMetalExport
                     Next oProp
                 Catch ex As Exception
                 End Try
+                cuttingAngleLeftModFromPart = cuttingAngleLeftMod
+                cuttingAngleRightModFromPart = cuttingAngleRightMod
 
                 Dim decimalSep As String
                 decimalSep = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
@@ -296,7 +298,26 @@ Partial Public Class frmSheetMetalExport
                             Dim assyDoc As AssemblyDocument = oAsmDoc
                             Dim occSameParts As ComponentOccurrencesEnumerator
                             occSameParts = assyDoc.ComponentDefinition.Occurrences.AllReferencedOccurrences(oDoc)
-                            DataGridView1.Rows(r).Cells(4).Value = qty + occSameParts.Count
+                            Dim sameInvisParts As Integer = 0
+                            For c As Integer = 1 To occSameParts.Count
+                                If occSameParts.Item(c).BOMStructure = BOMStructureEnum.kReferenceBOMStructure Then
+                                    sameInvisParts = sameInvisParts + 1
+                                ElseIf occSameParts.Item(c).Suppressed = True Then
+                                    sameInvisParts = sameInvisParts + 1
+                                Else
+                                    Try
+                                        Dim sameParent As ComponentOccurrence = occSameParts.Item(c).ParentOccurrence
+                                        If sameParent.BOMStructure = BOMStructureEnum.kReferenceBOMStructure Then
+                                            sameInvisParts = sameInvisParts + 1
+                                        Else
+                                            sameInvisParts = FindParents(occSameParts, c, sameInvisParts, BOMStructureEnum.kReferenceBOMStructure)
+                                        End If
+                                    Catch ex As Exception
+
+                                    End Try
+                                End If
+                            Next
+                            DataGridView1.Rows(r).Cells(4).Value = qty + occSameParts.Count - sameInvisParts
                             Exit For
                         End If
                     Next
