@@ -437,6 +437,7 @@ Partial Public Class frmSheetMetalSettings
                 ' The dialog's XML document replaces the in-memory work centers, which
                 ' IsWorkCentersDirty then compares with the file.
                 XmlWorkCenters = form.XmlDoc
+                form.Dispose()
                 If rslt = System.Windows.Forms.DialogResult.OK Then
                     bCheckWorkCenterCSV = True
                 End If
