@@ -177,6 +177,7 @@ Partial Public Class frmSheetMetalSettings
             dsPdfFontsXmlFile = printDialog.xmlFilePath
             btnApplySettings.Enabled = True
         End If
+        printDialog.Dispose()
     End Sub
     Private Sub txtPrefixPdfFileNaming_MouseHover(sender As Object, e As System.EventArgs) Handles txtPrefixPdfFileNaming.MouseHover
         tt2.ToolTipTitle = "Prefix"
@@ -400,9 +401,11 @@ Partial Public Class frmSheetMetalSettings
                     End If
                 ElseIf ReturnValue = "CheckedOutByOtherUser" Then
                     Msg.Warning("Config file is checked out by another user." & vbCrLf & "Contact your Vault administrator.", "Checked Out By Other User")
+                    Return ReturnValue
                 ElseIf ReturnValue = "NoPermissions" Then
                     If Msg.Confirm("You do not have adequate Vault permissions to perform this operation." & vbCrLf & "Contact your Vault administrator.", "Vault Permissions") = True Then
                     End If
+                    Return ReturnValue
                 ElseIf ReturnValue = Nothing Then
                     Msg.Warning("Unable To save " & oFileName & vbCrLf & "Is not found in Vault and can not created", "File Is Not In Vault")
                 End If
@@ -546,6 +549,12 @@ Partial Public Class frmSheetMetalSettings
         If MessageBox.Show(lng("Remove configuration [") & sConfig & "]" & vbCrLf & "Are you sure?", helper.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = DialogResult.No Then
             Exit Sub
         End If
+        Dim sVaultResult As String = VaultCheckOut(oLayerXMLfile)
+        Select Case sVaultResult
+            Case "ExistWithoutVault", "IsNotInVault", "IsCheckedOut", "ValidPath"
+            Case Else
+                Exit Sub
+        End Select
         ' The combo is moved to index 0 before the name is removed from AvailableConfigs.
         cboLayerConfig.SelectedIndex = 0
         helper.AvailableConfigs.Remove(sConfig)
@@ -553,9 +562,8 @@ Partial Public Class frmSheetMetalSettings
             cboLayerConfig.Enabled = False
         End If
         ' The XML is edited only for the statuses listed below. For "NoConnection" or any other
-        ' status, the layer file is left as it is, even though the name has already been removed
-        ' from AvailableConfigs.
-        Dim sVaultResult As String = VaultCheckOut(oLayerXMLfile)
+        ' status, the method has already returned and both the layer file and AvailableConfigs
+        ' are left as they are.
         Select Case sVaultResult
             Case "ExistWithoutVault"
                 DeleteConfig(sConfig)
@@ -613,7 +621,7 @@ Partial Public Class frmSheetMetalSettings
         With New OpenFileDialog
             .Title = "Select Configuration File [BrivaLix]"
             If File.Exists(txtAcadTemplateFile.Text) Then
-                .InitialDirectory = txtAcadTemplateFile.Text
+                .InitialDirectory = Path.GetDirectoryName(txtAcadTemplateFile.Text)
             Else
                 ' DesignDataPath is joined without a separator here, so it must already end with a
                 ' backslash.
