@@ -185,20 +185,18 @@ Public Class frmTableSort
         If cboSortby2.SelectedValue <> 1 Then
             rbnSortby2.Enabled = True
             rbnSortby2a.Enabled = True
-            ' Level 3 is rebuilt only when it is being enabled, so it keeps its list while level 2
-            ' changes between fields.
-            If cboSortby3.Enabled = False Then
-                cboSortby3.Enabled = True
+            ' Level 3 is rebuilt whenever level 2 is set to a field, so it never offers the
+            ' fields chosen above it.
+            cboSortby3.Enabled = True
 
-                If oTable = 0 Then 'sheetmetal
-                    FillComboBoxes(13, cboSortby1.SelectedValue, cboSortby2.SelectedValue)
-                Else
-                    FillComboBoxes(3, cboSortby1.SelectedValue, cboSortby2.SelectedValue)
-                End If
-
-
-                cboSortby3.SelectedValue = 1
+            If oTable = 0 Then 'sheetmetal
+                FillComboBoxes(13, cboSortby1.SelectedValue, cboSortby2.SelectedValue)
+            Else
+                FillComboBoxes(3, cboSortby1.SelectedValue, cboSortby2.SelectedValue)
             End If
+
+
+            cboSortby3.SelectedValue = 1
         Else
             rbnSortby2.Enabled = False
             rbnSortby2a.Enabled = False

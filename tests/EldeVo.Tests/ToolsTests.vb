@@ -120,6 +120,22 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub ConfigureSortingNeverOffersLevelTwosFieldAtLevelThree()
+        OpenFromRibbon()
+        Dim offered As Integer() = Nothing
+        Answering("frmTableSort", Sub(f)
+                                      Dim box = Function(name As String) CType(f.Controls.Find(name, True).Single(), ComboBox)
+                                      box("cboSortby1").SelectedValue = 6
+                                      box("cboSortby2").SelectedValue = 7
+                                      box("cboSortby2").SelectedValue = 5
+                                      offered = box("cboSortby3").Items.Cast(Of Object).Select(Function(i) CInt(i.Value)).ToArray()
+                                      Click("btnCancelSort")(f)
+                                  End Sub, Sub() CType(Member("tsmiDefaulSort"), ToolStripMenuItem).PerformClick())
+        Assert.DoesNotContain(5, offered)
+        Assert.Contains(7, offered)
+    End Sub
+
+    <Fact>
     Public Sub StartDialogModalIsStoredForTheNextStart()
         OpenFromRibbon()
         CType(Member("tsmiModal"), ToolStripMenuItem).PerformClick()
