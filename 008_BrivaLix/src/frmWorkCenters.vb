@@ -60,9 +60,8 @@ Public Class frmWorkCenters
             .Description = "Select folder to exclude/include"
             .ShowNewFolderButton = False
             .RootFolder = Environment.SpecialFolder.MyComputer
-            .ShowDialog()
             ' VB compares Nothing as an empty string, so only a non-empty path is added.
-            If .SelectedPath <> Nothing Then
+            If .ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso .SelectedPath <> Nothing Then
                 ListBox1.Items.Add(.SelectedPath)
                 btnApplyWorkCenters.Enabled = True
             End If
@@ -76,7 +75,7 @@ Public Class frmWorkCenters
         btnApplyWorkCenters.Enabled = False
 
 
-        If ListBox1.Items.Count <> 0 Then
+        If ListBox1.Items.Count <> 0 OrElse File.Exists(LibPath) Then
             Try
                 ' False overwrites the file, one path per line, the same format the loader reads
                 ' back.
