@@ -1,5 +1,5 @@
 // Stands in for the Publish Tool's PDF helper "Lib\EldevoPdfNotes.exe" (not in the tree), as the
-// export dialog starts it (frmSheetMetalExport.10.vb), with PdfPig:
+// export dialog starts it (frmSheetMetalExport.PdfFromDrawings.vb), with PdfPig:
 //   EldevoPdfNotes "<file.pdf>" "<notes>" False   stamps the notes on every page of the PDF, in place.
 //       notes: rows joined by ";", each row the PdfNotes.xml columns joined by ",":
 //       Active, text (the property already replaced by its value), FontSize (pt), FontColor (ACI),
