@@ -208,6 +208,7 @@ Partial Public Class frmSheetMetalExport
         }
         settingsForm.startPTsettings()
         settingsForm.ShowDialog()
+        settingsForm.Dispose()
         mySettings.ReadMySettings()
         RemoveHandler tsCB0.SelectedIndexChanged, AddressOf SetButtons
         LoadWorkCenters()

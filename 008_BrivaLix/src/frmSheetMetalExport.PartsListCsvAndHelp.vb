@@ -440,6 +440,7 @@ Partial Public Class frmSheetMetalExport
                 Settingsform.TopMost = False
                 Settingsform.startPTsettings()
                 Settingsform.ShowDialog()
+                Settingsform.Dispose()
                 Exit Function
 
             End If

@@ -419,6 +419,7 @@ Partial Public Class frmSheetMetalExport
                     ' After the settings dialog closes, the export continues with no configuration
                     ' name.
                     fSet.ShowDialog()
+                    fSet.Dispose()
                 End If
             End If
         End If
@@ -453,6 +454,7 @@ Partial Public Class frmSheetMetalExport
             fSet.TopMost = False
             fSet.startPTsettings()
             fSet.ShowDialog()
+            fSet.Dispose()
 
             ' Settings are read again so that a file chosen in the dialog is used.
             mySettings.ReadMySettings()

@@ -29,6 +29,7 @@ Partial Public Class frmSheetMetalExport
             Dim oFormSettings As New frmSheetMetalSettings With {.IV = IV, .AssemblyFolder = AssemblyFolder, .SheetMetalLic = strSheetMetalLic, .CommonFilesPath = CommonFilesPath, .TabPageSelect = 4, .ShowInTaskbar = False, .TopMost = False}
             oFormSettings.startPTsettings()
             oFormSettings.ShowDialog()
+            oFormSettings.Dispose()
             mySettings.ReadMySettings()
             strAcadIniFile = mySettings.AcadIniFile
             ' The settings dialog is the only chance to supply the INI; if it is still missing, no
@@ -132,6 +133,7 @@ Partial Public Class frmSheetMetalExport
                     Dim oFormSettings As New frmSheetMetalSettings With {.IV = IV, .AssemblyFolder = AssemblyFolder, .SheetMetalLic = strSheetMetalLic, .CommonFilesPath = CommonFilesPath, .TabPageSelect = 0, .ShowInTaskbar = False, .TopMost = False}
                     oFormSettings.startPTsettings()
                     oFormSettings.ShowDialog()
+                    oFormSettings.Dispose()
                 End If
             End If
         End If

@@ -96,6 +96,7 @@ Partial Public Class frmSheetMetalExport
 					}
 					PTsettings.startPTsettings()
 					PTsettings.ShowDialog()
+					PTsettings.Dispose()
 				End If
 			End If
 		End If
@@ -360,6 +361,7 @@ Partial Public Class frmSheetMetalExport
 							}
 							PTsettings.startPTsettings()
 							PTsettings.ShowDialog()
+							PTsettings.Dispose()
 						End If
 					End If
 					bDisabled = CheckIfFeatureLinesAreEnabled(oLayerArray1(2, 1), oLayerArray1(2, 2), row1, 11)
@@ -379,6 +381,7 @@ Partial Public Class frmSheetMetalExport
 							}
 							PTsettings.startPTsettings()
 							PTsettings.ShowDialog()
+							PTsettings.Dispose()
 						End If
 					End If
 					' Layer names are copied before the duplicate renaming below, so the DXF post

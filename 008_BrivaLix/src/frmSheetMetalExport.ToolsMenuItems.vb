@@ -270,6 +270,7 @@ Partial Public Class frmSheetMetalExport
 
 		oForm.startPTsettings()
 		Call oForm.ShowDialog()
+		oForm.Dispose()
 	End Sub
 
 	Public Sub DeleteUnfoldMethods(ByVal oSheetMetalCompDef As Inventor.SheetMetalComponentDefinition)
