@@ -365,7 +365,7 @@ Partial Public Class frmSheetMetalSettings
                     ' when the cell is empty.
                     If Me.dgvLayers.Rows(e.RowIndex).Cells(0).Value = True Then
                         CI.transColor = 7
-                        If Not Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value = Nothing Then CI.transColor = Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value
+                        If Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value IsNot Nothing AndAlso Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value.ToString() <> "" Then CI.transColor = Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value
                         CI.loadColors()
                         If CI.ShowDialog() = Windows.Forms.DialogResult.OK Then
                             Me.dgvLayers.Rows(e.RowIndex).Cells(3).Value = ""
