@@ -336,8 +336,8 @@ Partial Public Class frmSheetMetalExport
                     LabelSingleMass.Text = ""
                     Exit Sub
                 End If
-                ' All three branches write the same temp file; Image.FromFile holds that file open
-                ' for as long as the loaded image is alive.
+                ' All three branches write the same temp file; LoadThumbnailImage copies the image,
+                ' so the file is not held open for the next thumbnail.
                 Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
                 OleSavePictureFile(ipdThumb, CatchFile)
                 picPreview.Image = LoadThumbnailImage(CatchFile)
@@ -455,7 +455,7 @@ Partial Public Class frmSheetMetalExport
             ' No Metafile from a picture handle on Mono: the picture goes through a file as above.
             Dim CatchFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "PartThumbnail.wmf")
             OleSavePictureFile(ipdThumb, CatchFile)
-            Dim oMetafile As Image = Image.FromFile(CatchFile, True)
+            Dim oMetafile As Image = LoadThumbnailImage(CatchFile)
             Dim oCallback As New System.Drawing.Image.GetThumbnailImageAbort(AddressOf ThumbnailCallback)
             picPreview.Image = oMetafile.GetThumbnailImage(picPreview.Width, picPreview.Height, oCallback, IntPtr.Zero)
 
