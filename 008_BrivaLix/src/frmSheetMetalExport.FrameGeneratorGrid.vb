@@ -189,11 +189,6 @@ Partial Public Class frmSheetMetalExport
                     g_L = "-"
                 End Try
 
-                ' This keeps the part's angle strings, as read below, as the fallback
-                ' when parsing below throws.
-                Dim cuttingAngleLeftModFromPart As String = cuttingAngleLeftMod
-                Dim cuttingAngleRightModFromPart As String = cuttingAngleRightMod
-
                 Try
                     ' If both properties appear more than once, the last one wins. Values read
                     ' before an exception are kept.
@@ -206,8 +201,11 @@ Partial Public Class frmSheetMetalExport
                     Next oProp
                 Catch ex As Exception
                 End Try
-                cuttingAngleLeftModFromPart = cuttingAngleLeftMod
-                cuttingAngleRightModFromPart = cuttingAngleRightMod
+
+                ' This keeps the part's angle strings, as read above, as the fallback
+                ' when parsing below throws.
+                Dim cuttingAngleLeftModFromPart As String = cuttingAngleLeftMod
+                Dim cuttingAngleRightModFromPart As String = cuttingAngleRightMod
 
                 Dim decimalSep As String
                 decimalSep = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
