@@ -41,10 +41,8 @@ Partial Public Class frmSheetMetalExport
 
                 xlAppNewBook = xlAppTemplate.Workbooks.Open(strPartList)
             Catch ex As Exception
-                xlAppNewBook = Nothing
                 xlAppTemplate.Quit()
                 If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
-                xlAppTemplate = Nothing
                 Throw
             End Try
 
@@ -64,7 +62,6 @@ Partial Public Class frmSheetMetalExport
                 xlAppNewBook = Nothing
                 xlAppTemplate.Quit()
                 If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
-                xlAppTemplate = Nothing
                 Throw
             End Try
 
@@ -80,7 +77,6 @@ Partial Public Class frmSheetMetalExport
                 xlAppNewBook = Nothing
                 xlAppTemplate.Quit()
                 If IsComObject(xlAppTemplate) Then ReleaseComObject(xlAppTemplate)
-                xlAppTemplate = Nothing
                 Throw
             End Try
 
