@@ -168,6 +168,8 @@ Public Class Fraction2
             value = Math.Round(value * 16) / 16.0
             MessageBox.Show(value, "value2")
             Dim IntegerPart As Int64 = Math.Truncate(value)
+            ' A whole number has no fraction to reduce, e.g. 3 gives "3".
+            If value = IntegerPart Then Return IntegerPart.ToString
             Dim nr1 As Int64 = (value - IntegerPart).ToString.Substring(2)
             Dim nr2 As Int64 = CType("1" & StrDup(nr1.ToString.Length, "0"), Int64)
             Dim r As Long = gcd(nr1, nr2)
@@ -209,8 +211,9 @@ Public Class Form2
 
         Dim s As String = txtF1.Text
 
-        ' The text is converted to Decimal implicitly, so an empty box or non-numeric text
-        ' throws InvalidCastException.
+        ' Only text that passes IsNumeric is converted; an empty box or other text leaves the
+        ' result as it was.
+        If Not IsNumeric(s) Then Exit Sub
         x.Number = s
 
         txtFractions.Text = x.Value

@@ -25,12 +25,21 @@ Public Class PublishToolBatchTests
     End Sub
 
     <Fact>
-    Public Sub Button3RefusesTextThatIsNotANumber()
+    Public Sub Button3LeavesTheResultAloneForTextThatIsNotANumber()
         Using form = NewForm2()
-            Box(form, "txtF1").Text = "abc"
-            Dim ex = Assert.Throws(Of TargetInvocationException)(Sub() ClickButton3(form))
-            Assert.IsType(Of InvalidCastException)(ex.InnerException)
-            Assert.Equal("", Box(form, "txtFractions").Text)
+            For Each typed In {"abc", ""}
+                Box(form, "txtF1").Text = typed
+                ClickButton3(form)
+                Assert.Equal("", Box(form, "txtFractions").Text)
+            Next
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Calculate2GivesTheWholeNumberOrTheReducedFraction()
+        Dim calc As Object = Activator.CreateInstance(Assembly.LoadFrom(Path.Combine(AddInFolder, "Lib", "PublishToolBatch.exe")).GetType("PublishToolBatch.Fraction2+FractionCalculator"))
+        Dim results As New List(Of String)
+        WithDialogsClosed(Sub() results.AddRange({calc.Calculate2(3D), calc.Calculate2(2.5D)}))
+        Assert.Equal({"3", "2 1/2"}, results)
     End Sub
 End Class
