@@ -88,6 +88,8 @@ Public Sub readXML()
             If att IsNot Nothing Then
                 If att.Value = "Sheet Metal" Then
                     Me.rbnSheetMetal.Checked = True
+                ElseIf att.Value = "Profiles" Then
+                    Me.rbnProfiles.Checked = True
                 End If
             End If
 

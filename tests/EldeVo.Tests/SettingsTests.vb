@@ -265,12 +265,25 @@ Public Class SettingsTests
         f.Dispose()
 
         Assert.Empty(shown)
-        Dim wc = XDocument.Load(Path.Combine(designData, "Eldevo", "Workcenters.xml")).Root.Elements("Workcenter").Single()
+        Dim wcFile = Path.Combine(designData, "Eldevo", "Workcenters.xml")
+        Dim wc = XDocument.Load(wcFile).Root.Elements("Workcenter").Single()
         Assert.Equal("Laser|AND|All|Material|0|Steel", String.Join("|", wc.@Name, wc.@Operator, wc.@Type, wc.<Item>.@Property, wc.<Item>.@Condition, wc.<Item>.@Value))
-        ' Listed again when the dialog opens next time.
+        ' Listed again when the dialog opens next time; a Profiles work centre edited again keeps its type.
+        Dim xml = XDocument.Load(wcFile)
+        xml.Root.<Workcenter>.@Type = "Profiles"
+        xml.Save(wcFile)
         f = OpenSettings()
-        Assert.Contains("Laser", Ctl(Of DataGridView)(f, "dgvWorkCenters").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
+        grid = Ctl(Of DataGridView)(f, "dgvWorkCenters")
+        row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(2).Value) = "Laser").Index
+        Run(f, "dgvWorkCenters_CellClick", {grid, New DataGridViewCellEventArgs(3, row)}, 
+            onForm:=Sub(filters)
+                        Ctl(Of TextBox)(filters, "txtValue1").Text = "Stainless"
+                        Ctl(Of Button)(filters, "btnOkFilter").PerformClick()
+                    End Sub)
+        Click(f, "btnApplySettings_Click")
         f.Dispose()
+        wc = XDocument.Load(wcFile).Root.Elements("Workcenter").Single()
+        Assert.Equal("Profiles|Stainless", wc.@Type & "|" & wc.<Item>.@Value)
     End Sub
 
     <Fact>
