@@ -318,8 +318,8 @@ Partial Public Class frmSheetMetalSettings
     End Sub
     Private Sub DeleteMenuItemClick(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        ' Only the first selected row is removed.
-        If DataGridView2.SelectedRows.Count > 0 Then
+        ' Only the first selected row is removed; the empty new-row placeholder cannot be.
+        If DataGridView2.SelectedRows.Count > 0 AndAlso Not DataGridView2.SelectedRows(0).IsNewRow Then
             Dim row As System.Windows.Forms.DataGridViewRow
             row = DataGridView2.SelectedRows(0)
             DataGridView2.Rows.Remove(row)
@@ -331,8 +331,8 @@ Partial Public Class frmSheetMetalSettings
     End Sub
     Public Sub CreateUnfoldList()
         Try
-            ' The file is overwritten, not appended to. If a non-numeric value stops the loop, the
-            ' file keeps only the rows before it.
+            ' The file is overwritten, not appended to. A row with a non-numeric value is left out,
+            ' and the rows after it are still written.
             Dim w As New StreamWriter(CSVfileLinear, False, utf8WithoutBom)
             ' RowCount - 2 skips the last row, which is the grid's empty new-row placeholder.
             For i = 0 To DataGridView2.RowCount - 2
@@ -341,7 +341,7 @@ Partial Public Class frmSheetMetalSettings
                     w.WriteLine(DataGridView2.Rows(i).Cells(0).Value & ";" & DataGridView2.Rows(i).Cells(1).Value)
                 Else
                     MessageBox.Show("Value is not numeric." & vbNewLine & "Please enter a number.", My.Resources.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Exit For
+                    Continue For
                 End If
 
             Next

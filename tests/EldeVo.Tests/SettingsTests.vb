@@ -287,6 +287,20 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub TheUnfoldListKeepsEveryNumericRow()
+        Dim linear = Path.Combine(designData, "Bend Tables", "Linear.csv")
+        Directory.CreateDirectory(Path.GetDirectoryName(linear))
+        File.WriteAllLines(linear, {"A;1", "B;x", "C;2"})
+        Dim f = OpenSettings()
+        AddNaming(f, "Part Number")
+        Ctl(Of DataGridView)(f, "DataGridView2").Rows(2).Cells(1).Value = "2.5"
+        Click(f, "btnApplySettings_Click")
+        f.Dispose()
+        Assert.Equal({"A;1", "C;2.5"}, File.ReadAllLines(linear))
+        Assert.Equal({"Publish Tool"}, shown)
+    End Sub
+
+    <Fact>
     Public Sub UserSettingsAreExportedAndImported()
         Dim exported = Path.Combine(designData, "Mine.EldeVoSettings")
         Dim f = OpenSettings()
