@@ -1020,17 +1020,18 @@ Public Class frmMark
             Dim ff = CurrentTextBox.FormattedText 'Style
 
             ' Keeps the separator already stored: with '0,5' stored and 0.35 chosen, the new value
-            ' is written as '0,35'.
+            ' is written as '0,35'. Only the first occurrence, the FontSize, is replaced, so the
+            ' same digits in the mark text stay.
             If ff.StartsWith("<StyleOverride") Then
 
                 If tS.Contains(".") Then
                     newTs = newTs.Replace(",", ".")
-                    CurrentTextBox.FormattedText = Replace(ff, tS, newTs)
+                    CurrentTextBox.FormattedText = Replace(ff, tS, newTs, 1, 1)
                 ElseIf tS.Contains(",") Then
                     newTs = newTs.Replace(".", ",")
-                    CurrentTextBox.FormattedText = Replace(ff, tS, newTs)
+                    CurrentTextBox.FormattedText = Replace(ff, tS, newTs, 1, 1)
                 Else
-                    CurrentTextBox.FormattedText = Replace(ff, tS, textHeight)
+                    CurrentTextBox.FormattedText = Replace(ff, tS, textHeight, 1, 1)
                 End If
 
 
@@ -1066,6 +1067,8 @@ Public Class frmMark
 
     Public Sub updateProperty(sender As Object, e As EventArgs)
 
+        ' After Delete no part is picked; the choice is kept for the next pick.
+        If PartDoc Is Nothing Then Return
         Select Case cboProperty.SelectedItem
             Case "File Name"
                 grpProperty.Text = $"[{System.IO.Path.GetFileNameWithoutExtension(PartDoc.FullFileName)}]"
@@ -1222,7 +1225,8 @@ Public Class frmMark
 
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
 
-        If CurrentTextBox Is Nothing Then
+        ' A text box whose mark could not be created has no feature to delete.
+        If CurrentTextBox Is Nothing OrElse mark_feature Is Nothing Then
             Return
         End If
 

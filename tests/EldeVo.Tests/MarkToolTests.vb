@@ -96,9 +96,14 @@ Public Class MarkToolTests
             Assert.Equal("3 mm", Ctl(Of ComboBox)(form, "cboSize").Text)
             Ctl(Of TextBox)(form, "TextBox1").Text = "BR-100-A"
             Ctl(Of Button)(form, "btnUpdateText").PerformClick()
+            Assert.Equal("BR-100-A", Marks(part).Single().Text)
+            ' A new size changes the size only, even where the text holds the old size's digits.
+            Ctl(Of TextBox)(form, "TextBox1").Text = "BR-0.3"
+            Ctl(Of Button)(form, "btnUpdateText").PerformClick()
+            Ctl(Of ComboBox)(form, "cboSize").SelectedItem = "5 mm"
         End Using
 
-        Assert.Equal("BR-100-A", Marks(part).Single().Text)
+        Assert.Equal("BR-0.3", Marks(part).Single().Text)
     End Sub
 
     <Fact>
@@ -107,6 +112,8 @@ Public Class MarkToolTests
         Dim part = OpenPart(app, SavedPartWithMark())
         Using form = StartMarkTool(app, "True;False")
             Ctl(Of Button)(form, "btnDelete").PerformClick()
+            ' With no part picked, another property is only chosen for the next pick.
+            Ctl(Of ComboBox)(form, "cboProperty").SelectedItem = "Description"
         End Using
 
         Assert.Empty(Marks(part))
