@@ -43,7 +43,7 @@ Partial Public Class frmSheetMetalExport
                 Dim strBestandsnaam As String = ProDoc.FullFileName
 
                 strFileName = Nothing
-                strFileName = BuildFileName(ProDoc, config.StepFileNaming, iDXF, "stp")
+                strFileName = BuildFileName(ProDoc, config.StepFileNaming, iDXF, ExpFormat.TrimStart("."c))
 
                 strDir = FolderLocation(strBestandsnaam, AblaufFolder)
 

@@ -154,6 +154,11 @@ Public Class ExportTests
         Export(form, 0, "rbnExportOptionsSTEPflat", "Plate")
         Assert.Contains("'Plate'", IO.File.ReadAllText(Path.Combine(_out, "PL-200.stp")))
         Assert.False(IO.File.Exists(Path.Combine(_out, "PL-200.sat")))
+        ' IGES from the All Parts grid.
+        Application.DoEvents()
+        Ctl(Of ToolStripComboBox)(form, "tsCB0").ComboBox.SelectedValue = 200
+        Export(form, 0, "rbnExportOptionsIGES", "Shaft")
+        Assert.Contains("SH-020.igs", IO.File.ReadAllText(Path.Combine(_out, "SH-020.igs")))
     End Sub
 
     <Fact>
