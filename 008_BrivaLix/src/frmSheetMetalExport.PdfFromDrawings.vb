@@ -181,10 +181,11 @@ Partial Public Class frmSheetMetalExport
                         XMLlib.TopFolder = LabelPDF1
                     Else
                         Try
-                            ' If the property set or property is missing, TopFolder keeps what it
-                            ' held before: the configured label, or the previous row's value.
+                            ' If the property set or property is missing, TopFolder is the
+                            ' configured label, not the previous row's value.
                             XMLlib.TopFolder = oDoc.PropertySets.Item(LabelPDFprop1).Item(LabelPDF1).Value
                         Catch ex As Exception
+                            XMLlib.TopFolder = LabelPDF1
                         End Try
                     End If
                     If LabelPDFprop2 = Nothing Then

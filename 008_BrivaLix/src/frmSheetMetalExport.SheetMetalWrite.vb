@@ -486,10 +486,12 @@ Partial Public Class frmSheetMetalExport
 							If FolderRulesIprop = Nothing Then
 								XMLlib.TopFolder = FolderRulesXML
 							Else
-								' If the property is missing, TopFolder keeps its previous value.
+								' If the property is missing, TopFolder is the configured label, not the
+								' previous part's value.
 								Try
 									XMLlib.TopFolder = oPartDoc.PropertySets.Item(FolderRulesIprop).Item(FolderRulesXML).Value
 								Catch ex As Exception
+									XMLlib.TopFolder = FolderRulesXML
 								End Try
 							End If
 							If SubFolderRulesIprop = Nothing Then

@@ -95,6 +95,19 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub AFolderStructureOnAPropertyPutsAPartWithoutItInTheLabelsFolder()
+        Dim layersFile = Path.Combine(_work, "Design Data", "Eldevo", "DXFlayers.xml")
+        Dim layers = XDocument.Load(layersFile)
+        layers.Root.Element("Default").Add(<CreateFolderStructure Set="True" TopFolder="ERP_Nummer" SubFolder="Nothing"/>)
+        layers.Save(layersFile)
+        Dim bracket = Path.Combine(_work, "Bracket.ipt")
+        File.WriteAllText(bracket, File.ReadAllText(bracket).Replace("<Property name=""ERP_Nummer"" id=""2"" type=""String"">100245</Property>", ""))
+        Export(Open("Frame.iam"), 0, "rbnExportOptionsDXF", "Bracket", "Plate")
+        Assert.Equal({"100246/PL-200.dxf", "ERP_Nummer/BR-100.dxf"},
+                     Directory.GetFiles(_out, "*.dxf", SearchOption.AllDirectories).Select(Function(f) f.Substring(_out.Length + 1).Replace("\", "/")).OrderBy(Function(f) f))
+    End Sub
+
+    <Fact>
     Public Sub ATickedPartsDrawingExportsToPdf()
         Dim form = Open("Frame.iam")
         SetSetting(form, "PDFSheetRange", False)     ' all sheets
