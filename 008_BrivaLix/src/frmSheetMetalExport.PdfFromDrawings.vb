@@ -219,7 +219,8 @@ Partial Public Class frmSheetMetalExport
                 'PDF Note
                 If mySettings.PrintQTYtoPDF Then
                     Dim sPath As String = System.IO.Path.Combine(oDesignProjectMgr.ActiveDesignProject.DesignDataPath, "Eldevo\PdfNotes.xml")
-                    Dim oNotes As New DataSet, oTable As DataTable = Nothing
+                    ' The table stays empty when the notes file cannot be read, so no note is added.
+                    Dim oNotes As New DataSet, oTable As New DataTable
                     Dim sNotes As String = Nothing
                     If System.IO.File.Exists(sPath) Then
                         Try

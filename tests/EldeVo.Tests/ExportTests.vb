@@ -115,6 +115,12 @@ Public Class ExportTests
         Dim pdf = Directory.GetFiles(_out, "*.pdf").Single()
         Assert.Equal("BR-100.pdf", Path.GetFileName(pdf))     ' named from the model (PdfFileNaming)
         Assert.Equal(2, PdfTranslatorAddIn.PageCount(pdf))    ' Bracket.idw: two sheets, all printed
+        ' With quantities on the PDF, a notes file that cannot be read adds no note.
+        File.Delete(pdf)
+        File.WriteAllText(Path.Combine(_work, "Design Data", "Eldevo", "PdfNotes.xml"), "<Notes")
+        SetSetting(form, "PrintQTYtoPDF", True)
+        Export(form, 1, "rbnExportOptionsPDF", "Bracket")
+        Assert.Equal(2, PdfTranslatorAddIn.PageCount(pdf))
     End Sub
 
     <Fact>
