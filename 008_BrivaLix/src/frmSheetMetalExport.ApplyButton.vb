@@ -356,7 +356,7 @@ Partial Public Class frmSheetMetalExport
                         Dim strAuftragsPDF = cboFlatPatternMap.Text & "\" & TargetFolder & strDrawingsPrefix & strDrawNumber & ".pdf"
 
                         'If no printer
-                        If mySettings.ApprenticePrinter = "NONE" Then
+                        If mySettings.ApprenticePrinter = "NONE" Or mySettings.ApprenticePrinter = Nothing Then
 
                             GeneratePDF(PDFAddIn, indexPrintFileName, mySettings.ApprenticeFolder)
 
