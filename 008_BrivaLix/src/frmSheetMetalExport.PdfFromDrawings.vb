@@ -370,6 +370,15 @@ Partial Public Class frmSheetMetalExport
         Next
 
         PdfFileList.Sort()
+        ' Merged as in GeneratePDF, in name order.
+        If oMerge And PdfFileList.Count > 1 Then
+            Dim strFile = System.IO.Path.Combine(cboFlatPatternMap.Text, System.IO.Path.GetFileNameWithoutExtension(helper.MainAssemblyDoc.FullFileName) & "_merged.pdf")
+            Dim psi As New ProcessStartInfo
+            psi.WorkingDirectory = System.IO.Path.Combine(AssemblyFolder, "Lib")
+            psi.FileName = System.IO.Path.Combine(AssemblyFolder, "Lib\EldevoPdfNotes.exe")
+            psi.Arguments = String.Format("""{0}"" ""{1}"" {2}", strFile, String.Join(";", PdfFileList.ToArray()), "True")
+            Process.Start(psi).WaitForExit()
+        End If
         Return iPartCount
     End Function
 

@@ -124,6 +124,18 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub TheDrawingsGridMergesItsPdfsWhenAsked()
+        File.Copy(Path.Combine(_work, "Bracket.idw"), Path.Combine(_work, "Plate.idw"))
+        Dim form = Open("Frame.iam")
+        SetSetting(form, "PDFSheetRange", False)
+        Application.DoEvents()
+        Ctl(Of ToolStripComboBox)(form, "tsCB0").ComboBox.SelectedValue = 202
+        Ctl(Of CheckBox)(form, "chkMergerPDF").Checked = True
+        Export(form, 1, "rbnExportOptionsPDF", "Bracket.idw", "Plate.idw")
+        Assert.Equal(4, PdfTranslatorAddIn.PageCount(Path.Combine(_out, "Frame_merged.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub TheBomExportsToXml()
         ' The share of the XMLoutput setting, mapped with net.exe (stubs/Explorer, on PATH as the README starts the host).
         Environment.SetEnvironmentVariable("PATH", Path.Combine(RepoRoot, "stubs", "Explorer") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
