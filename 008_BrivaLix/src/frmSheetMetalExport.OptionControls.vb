@@ -357,10 +357,10 @@ Partial Public Class frmSheetMetalExport
         If IV.ActiveEditDocument.DocumentType = Inventor.DocumentTypeEnum.kPartDocumentObject Then
             ' Active part only
             PartDoc = IV.ActiveEditDocument
-            ' The cast assumes the active part is sheet metal; a part without a flat pattern is
-            ' skipped here rather than unfolded.
-            Dim SMCompDef As SheetMetalComponentDefinition = CType(PartDoc, PartDocument).ComponentDefinition
-            If SMCompDef.HasFlatPattern = True Then
+            ' A part that is not sheet metal, or has no flat pattern, is skipped here rather than
+            ' unfolded.
+            Dim SMCompDef As SheetMetalComponentDefinition = TryCast(CType(PartDoc, PartDocument).ComponentDefinition, SheetMetalComponentDefinition)
+            If SMCompDef IsNot Nothing AndAlso SMCompDef.HasFlatPattern = True Then
 
                 Parameter.CreateParams(PartDoc, change)
                 ' A part is listed only when CreateParams reports at least one parameter across

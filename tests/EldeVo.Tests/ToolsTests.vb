@@ -250,6 +250,13 @@ Public Class ToolsTests
         Dim params = CType(bracket.ComponentDefinition.Parameters, IEnumerable).Cast(Of Inventor.Parameter).ToDictionary(Function(x) x.Name, Function(x) x.Expression)
         Assert.Equal("120 mm", params("G_L"))
         Assert.Equal("80 mm", params("XB"))
+        ' On a part that is not sheet metal there is nothing to write.
+        form.Close()
+        Dim shaft As Inventor.PartDocument = app.Documents.Open(Path.Combine(folder, "Shaft.ipt"), True)
+        app.CommandManagerImpl.Definitions.Find("EldeVo:PublishTool").Execute()
+        form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.GetType().Name = "frmSheetMetalExport")
+        WithDialogsClosed(Sub() CType(Member("tsmSetDim"), ToolStripMenuItem).PerformClick())
+        Assert.DoesNotContain(CType(shaft.ComponentDefinition.Parameters, IEnumerable).Cast(Of Inventor.Parameter), Function(x) x.Name = "G_L")
     End Sub
 
     <Fact>
