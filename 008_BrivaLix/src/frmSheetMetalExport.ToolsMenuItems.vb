@@ -208,13 +208,13 @@ Partial Public Class frmSheetMetalExport
 		If GetChar(flattest, 9) = "1" Then
 			Try
 				If oSheet.Bends.Count > 0 Then
-					' The digit is set only when no object carries the visible-side attribute. Any
-					' exception leaves the digit at 0.
+					' The digit and the message are set only when no object carries the visible-side
+					' attribute. Any exception leaves the digit at 0.
 					If opart.AttributeManager.FindObjects("EldevoNameSet", "EldevoName", "Geslepen zijde").Count = 0 Then
 						error_result(4) = "1"
+						oNotFlatstring &= "Geen zichtzijde ingesteld."
+						oNotFlatstring &= vbCrLf
 					End If
-					oNotFlatstring &= "Geen zichtzijde ingesteld."
-					oNotFlatstring &= vbCrLf
 				End If
 			Catch err As Exception
 			End Try

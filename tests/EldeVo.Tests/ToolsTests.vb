@@ -273,6 +273,18 @@ Public Class ToolsTests
     End Sub
 
     <Fact>
+    Public Sub TheVisibleSideCheckSaysNothingWhenASideIsSet()
+        Directory.CreateDirectory(Path.GetDirectoryName(SettingsFile))
+        Call <Settings><CheckFlatPattern>000000001</CheckFlatPattern></Settings>.Save(SettingsFile)
+        Dim bracket = app.Documents.Cast(Of DocumentImpl).Single(Function(d) d.FullFileName.EndsWith("Bracket.ipt"))
+        Call New AttributeSetsImpl(bracket, New Object()).Add("EldevoNameSet").Add("EldevoName", Inventor.ValueTypeEnum.kStringType, "Geslepen zijde")
+        OpenFromRibbon()
+        Dim flat = Grid.Rows(RowOf("Bracket")).Cells(9)
+        Assert.Equal("a", CStr(flat.Tag))     ' checked, nothing flagged
+        Assert.DoesNotContain("Geen zichtzijde", flat.ToolTipText)
+    End Sub
+
+    <Fact>
     Public Sub ReadFromVaultMarksADrawingTheVaultHasNewer()
         Dim vault = Directory.CreateDirectory(Path.Combine(folder, "Vault")).FullName
         Environment.SetEnvironmentVariable("ELDEVO_VAULT", vault)
