@@ -547,7 +547,7 @@ Partial Public Class frmSheetMetalExport
 
 	Public Sub ExportToSTL()
 		Dim stl As TranslatorAddIn
-		stl = IV.ApplicationAddIns.ItemById("{533E9A98-FC3B-11D4-8E7E-0010 41CD80}")
+		stl = IV.ApplicationAddIns.ItemById("{533E9A98-FC3B-11D4-8E7E-0010B541CD80}")
 		If stl Is Nothing Then
 			MsgBox("Could not access STL translator.")
 			Exit Sub
@@ -566,7 +566,8 @@ Partial Public Class frmSheetMetalExport
 			options.Value("ExportColor") = False
 			oContext.Type = IOMechanismEnum.kFileBrowseIOMechanism
 			Dim Datamed As Inventor.DataMedium = IV.TransientObjects.CreateDataMedium
-			Datamed.FileName = "C:\temp\test2.stl"
+			' Written beside the document, under its own name.
+			Datamed.FileName = Path.ChangeExtension(IV.ActiveDocument.FullFileName, ".stl")
 			stl.SaveCopyAs(IV.ActiveDocument, oContext, options, Datamed)
 		End If
 	End Sub
