@@ -275,7 +275,7 @@ Public Class SettingsTests
         f = OpenSettings()
         grid = Ctl(Of DataGridView)(f, "dgvWorkCenters")
         row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(2).Value) = "Laser").Index
-        Run(f, "dgvWorkCenters_CellClick", {grid, New DataGridViewCellEventArgs(3, row)}, 
+        Run(f, "dgvWorkCenters_CellClick", {grid, New DataGridViewCellEventArgs(3, row)},
             onForm:=Sub(filters)
                         Ctl(Of TextBox)(filters, "txtValue1").Text = "Stainless"
                         Ctl(Of Button)(filters, "btnOkFilter").PerformClick()
